@@ -427,7 +427,7 @@ Public Class FrmBugRapport
             Catch ex As IOException
                 Exit Do
 
-            Catch ex As Security.SecurityException
+            Catch ex As System.Security.SecurityException
                 Exit Do
 
             Catch ex As WebException
