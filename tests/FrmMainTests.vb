@@ -1,5 +1,7 @@
 Imports ValnoVia.My
+Imports ValnoVia.Tests.ProgramFixture
 
+<Collection("Program")>
 Public Class FrmMainTests
     <Fact>
     Public Sub StartShowsMainWindowInSavedLanguage()
