@@ -147,9 +147,9 @@ Public Class FrmGraph
         ColumnIndices.Clear()
         EnabledColumns.Clear()
         BgwLoader.Dispose()
-        ' A count of 1 is treated as no other graph being open, and the main menu items for
-        ' closing and window switching are turned off.
-        If FrmMain.MdiChildren.Count = 1 Then
+        ' With no other graph open, the main menu items for closing and window switching are
+        ' turned off. Whether this form is still among the children here differs per runtime.
+        If Not FrmMain.MdiChildren.Any(Function(f) f IsNot Me) Then
             ' Geen ander form open ? Dan kan CloseAll weg - knop Bestand-Sluit-Alles en menu window uitschakelern
             FrmMain.mnuFileClose.Enabled = False
             FrmMain.mnuFileCloseAll.Enabled = False
@@ -167,7 +167,7 @@ Public Class FrmGraph
             .Height = Size.Height
             .Width = Size.Width
         End With
-        Text = CsvLogFile.Replace(".csv", "").Replace(".CSV", "").Substring(CsvLogFile.LastIndexOf("\") + 1)
+        Text = CsvLogFile.Replace(".csv", "").Replace(".CSV", "").Substring(CsvLogFile.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
         ' The check state comes from OptMMA, and MnuOptHideMinMax_Click keeps the two in step.
         mnuOptHideMinMax.Checked = My.Settings.OptMMA
         Me.BackColor = Chart1.BackColor

@@ -7,12 +7,16 @@ Public Class ProgramFixture
     Implements IDisposable
     Private Shared oMain As Form
     Private Shared oThread As Threading.Thread
+    ''' <summary>The titles of the graph windows open once the program has started.</summary>
+    Public Shared StartGraphs As String()
 
     Public Sub New()
         ' The program starts in the saved language: Dutch here, so that a start in English by
         ' default would show.
         ValnoVia.My.MySettings.Default.CurrentLng = "nl"
-        oThread = New Threading.Thread(Sub() ValnoVia.My.MyProject.Application.Run(New String() {}))
+        ' It starts with a log file as its argument, as the CSV file link starts it.
+        Dim sStartLog As String = MakeLog("start.csv", "TEMP;TAVG;TMIN;TMAX", "1;LOG;d1;20;20;19;21")
+        oThread = New Threading.Thread(Sub() ValnoVia.My.MyProject.Application.Run({sStartLog}))
         oThread.SetApartmentState(Threading.ApartmentState.STA)
         oThread.IsBackground = True
         oThread.Start()
@@ -23,6 +27,13 @@ Public Class ProgramFixture
             Threading.Thread.Sleep(50)
             oMain = Application.OpenForms.OfType(Of ValnoVia.FrmMain).FirstOrDefault
         End While
+        ' Opening a graph enables Close all; without it no graph was opened at the start.
+        Try
+            WaitFor(Function() ValnoVia.My.MyProject.Forms.FrmMain.mnuFileCloseAll.Enabled)
+        Catch ex As TimeoutException
+        End Try
+        StartGraphs = Ui(Function() oMain.MdiChildren).Select(Function(f) WaitLoaded(f).Text).ToArray
+        CloseGraphs()
     End Sub
 
     Public Shared Function Ui(Of T)(fn As Func(Of T)) As T
@@ -40,6 +51,53 @@ Public Class ProgramFixture
             If Now > dEnd Then Throw New TimeoutException("condition not met")
             Threading.Thread.Sleep(50)
         End While
+    End Sub
+
+    ''' <summary>
+    ''' Runs a click that shows a modal dialog (MsgBox, InputBox), closes that dialog and returns its
+    ''' title and texts, read from its controls and its own string fields.
+    ''' </summary>
+    Public Shared Function CloseDialogOf(click As Action) As String
+        Dim aBefore As List(Of Form) = Ui(Function() Application.OpenForms.Cast(Of Form).ToList)
+        oMain.BeginInvoke(click)
+        Dim oDialog As Form = Nothing
+        WaitFor(Function()
+                    oDialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Not aBefore.Contains(f) AndAlso f.Visible)
+                    Return oDialog IsNot Nothing
+                End Function)
+        Dim sText As String = Ui(Function() String.Join(vbLf, {oDialog.Text}.
+            Concat(oDialog.Controls.Cast(Of Control).Select(Function(c) c.Text)).
+            Concat(oDialog.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+                   Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(oDialog))))))
+        Ui(Sub() oDialog.Close())
+        Return sText
+    End Function
+
+    ''' <summary>Opens a log in a graph window as the program does and waits until it has loaded.</summary>
+    Public Shared Function OpenLog(sFile As String) As ValnoVia.FrmGraph
+        Dim oGraph As ValnoVia.FrmGraph = Ui(Function()
+                                                 ValnoVia.My.MyProject.Forms.FrmMain.OpenGraph(sFile)
+                                                 Return ValnoVia.My.MyProject.Forms.FrmMain.MdiChildren.Last
+                                             End Function)
+        Return WaitLoaded(oGraph)
+    End Function
+
+    ''' <summary>Waits until the graph window shows and its chart has been rendered.</summary>
+    Public Shared Function WaitLoaded(oGraph As ValnoVia.FrmGraph) As ValnoVia.FrmGraph
+        WaitFor(Function() oGraph.Visible AndAlso oGraph.Chart1.ChartAreas.Count > 0)
+        Return oGraph
+    End Function
+
+    ''' <summary>Writes a log file in a fresh folder: a TYPE line of the columns, then the lines.</summary>
+    Public Shared Function MakeLog(sName As String, sColumns As String, ParamArray sLines As String()) As String
+        Dim sFile As String = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, IO.Path.GetRandomFileName)).FullName, sName)
+        IO.File.WriteAllLines(sFile, {"IDX;TYPE;DATE;" & sColumns}.Concat(sLines))
+        Return sFile
+    End Function
+
+    ''' <summary>Closes every graph window, as File > Close all does.</summary>
+    Public Shared Sub CloseGraphs()
+        Ui(Sub() ValnoVia.My.MyProject.Forms.FrmMain.mnuFileCloseAll.PerformClick())
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
