@@ -922,7 +922,7 @@ Public Class FrmGraph
         ' Index 0 has no previous child.
         If Not iChildFormNumber - 1 < 0 Then
             With FrmMain.MdiChildren(iChildFormNumber - 1)
-                .Focus()
+                .Activate()
             End With
         End If
         WhereAmI()
@@ -933,7 +933,7 @@ Public Class FrmGraph
         ' The last child has no next child.
         If iChildFormNumber + 1 < FrmMain.MdiChildren.Length Then
             With FrmMain.MdiChildren(iChildFormNumber + 1)
-                .Focus()
+                .Activate()
             End With
         End If
         WhereAmI()
