@@ -80,7 +80,7 @@ Public Class FrmBugRapport
                               "&pw=" & My.Settings.DBG_pass
 
 
-            Dim sResponse = Http_request("https://www.bugreports.example/bug_report.php", sParameters & _
+            Dim sResponse = Http_request(My.Settings.BugReportUrl, sParameters & _
                               IIf(My.Settings.DBG_mail <> "", "&e=" & My.Settings.DBG_mail, "") & _
                               "&b=" & Uri.EscapeDataString(txtProblem.Text), True)
 
@@ -113,7 +113,7 @@ Public Class FrmBugRapport
 
                     Me.WindowState = FormWindowState.Normal
 
-                    sResponse = Http_request("https://www.bugreports.example/bug_report.php", _
+                    sResponse = Http_request(My.Settings.BugReportUrl, _
                                   sParameters & "&bid=" & iBugId & "&f=" & SFileName, True, sScreenshot)
 
                     If sResponse.LastIndexOf("File:") > -1 Then
@@ -182,7 +182,7 @@ Public Class FrmBugRapport
                 ' For bug 42 at stamp 1234567890 this gives "mlv_42_1234567890.png" in the user
                 ' app data folder.
                 sNewName = Application.UserAppDataPath & "\mlv_" & iBugId & "_" & UnixTimeStamp & ".png"
-                bmp.Save(sNewName, Imaging.ImageFormat.Png)
+                bmp.Save(sNewName.Replace("\"c, IO.Path.DirectorySeparatorChar), Imaging.ImageFormat.Png)
             End Using
         Catch ex As Exception
             ' On any capture or save failure the caller receives an empty string.
@@ -240,7 +240,7 @@ Public Class FrmBugRapport
                               "&pw=" & My.Settings.DBG_pass & _
                               IIf(My.Settings.DBG_mail <> "", "&e=" & My.Settings.DBG_mail, "")
 
-            Dim sResponse = Http_request("https://www.bugreports.example/bug_report.php", sParameters, True)
+            Dim sResponse = Http_request(My.Settings.BugReportUrl, sParameters, True)
             MsgBox(sResponse, MsgBoxStyle.Information, "Bug Rapport: User test")
 
         Catch ex As Exception
@@ -256,7 +256,7 @@ Public Class FrmBugRapport
             Dim reply As PingReply
 
             Try
-                reply = pinger.Send("ping.example")
+                reply = pinger.Send(My.Settings.PingHost)
 
                 If reply.Status = IPStatus.Success Then
                     Return True

@@ -120,4 +120,60 @@ Public Class FrmMain
         Next
     End Sub
 
+    Private Sub MnuHelpAbout_Click(sender As Object, e As EventArgs) Handles mnuHelpAbout.Click
+        With My.Application.Info
+            MsgBox(.ProductName & " " & VersionX(True) & vbCrLf & .Copyright, MsgBoxStyle.Information, mnuHelpAbout.Text)
+        End With
+    End Sub
+
+    Private Sub MnuHelpBug_Click(sender As Object, e As EventArgs) Handles mnuHelpBug.Click
+        Call Load_lng(FrmBugRapport)
+        FrmBugRapport.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Shows History.txt, which ships beside the program.
+    ''' </summary>
+    Private Sub MnuHelpHistory_Click(sender As Object, e As EventArgs) Handles mnuHelpHistory.Click
+        Dim sFile As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(FrmMain).Assembly.Location), "History.txt")
+        Try
+            MsgBox(IO.File.ReadAllText(sFile), MsgBoxStyle.Information, mnuHelpHistory.Text)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, mnuHelpHistory.Text)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The update address answers with the newest version, which is compared with this one.
+    ''' </summary>
+    Private Sub MnuHelpUpdate_Click(sender As Object, e As EventArgs) Handles mnuHelpUpdate.Click
+        Try
+            Dim sNewest As String
+            Using oClient As New Net.WebClient
+                sNewest = oClient.DownloadString(My.Settings.UpdateUrl).Trim
+            End Using
+            If New Version(sNewest) > New Version(VersionX(True)) Then
+                MsgBox("Version " & sNewest & " is available; this is version " & VersionX(True) & ".", MsgBoxStyle.Information, mnuHelpUpdate.Text)
+            Else
+                MsgBox("Version " & VersionX(True) & " is up to date.", MsgBoxStyle.Information, mnuHelpUpdate.Text)
+            End If
+        Catch ex As Exception
+            MsgBox("Could not check for an update: " & ex.Message, MsgBoxStyle.Exclamation, mnuHelpUpdate.Text)
+        End Try
+    End Sub
+
+    Private Sub MnuHelpLogFile_Click(sender As Object, e As EventArgs) Handles mnuHelpLogFile.Click
+        Try
+            ' Mono does not hand a file that is no program to the desktop's opener, so xdg-open is
+            ' asked for it there.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """" & My.Application.LogFile & """")
+            Else
+                Process.Start(My.Application.LogFile)
+            End If
+        Catch ex As Exception
+            MsgBox(My.Application.LogFile & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, mnuHelpLogFile.Text)
+        End Try
+    End Sub
+
 End Class

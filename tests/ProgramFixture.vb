@@ -14,6 +14,7 @@ Public Class ProgramFixture
         ' The program starts in the saved language: Dutch here, so that a start in English by
         ' default would show.
         ValnoVia.My.MySettings.Default.CurrentLng = "nl"
+        Dim oRunnerOut As IO.TextWriter = Console.Out
         ' It starts with a log file as its argument, as the CSV file link starts it.
         Dim sStartLog As String = MakeLog("start.csv", "TEMP;TAVG;TMIN;TMAX", "1;LOG;d1;20;20;19;21")
         oThread = New Threading.Thread(Sub() ValnoVia.My.MyProject.Application.Run({sStartLog}))
@@ -27,6 +28,8 @@ Public Class ProgramFixture
             Threading.Thread.Sleep(50)
             oMain = Application.OpenForms.OfType(Of ValnoVia.FrmMain).FirstOrDefault
         End While
+        ' The program sent the Console to its log file; the runner's report goes on to both.
+        Console.SetOut(New TeeWriter(oRunnerOut, Console.Out))
         ' Opening a graph enables Close all; without it no graph was opened at the start.
         Try
             WaitFor(Function() ValnoVia.My.MyProject.Forms.FrmMain.mnuFileCloseAll.Enabled)
@@ -55,9 +58,10 @@ Public Class ProgramFixture
 
     ''' <summary>
     ''' Runs a click that shows a modal dialog (MsgBox, InputBox), closes that dialog and returns its
-    ''' title and texts, read from its controls and its own string fields.
+    ''' title and texts, read from its controls and its own string fields; with sButton it answers
+    ''' with that button.
     ''' </summary>
-    Public Shared Function CloseDialogOf(click As Action) As String
+    Public Shared Function CloseDialogOf(click As Action, Optional sButton As String = Nothing) As String
         Dim aBefore As List(Of Form) = Ui(Function() Application.OpenForms.Cast(Of Form).ToList)
         oMain.BeginInvoke(click)
         Dim oDialog As Form = Nothing
@@ -69,7 +73,11 @@ Public Class ProgramFixture
             Concat(oDialog.Controls.Cast(Of Control).Select(Function(c) c.Text)).
             Concat(oDialog.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
                    Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) CStr(f.GetValue(oDialog))))))
-        Ui(Sub() oDialog.Close())
+        If sButton Is Nothing Then
+            Ui(Sub() oDialog.Close())
+        Else
+            Ui(Sub() oDialog.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = sButton).PerformClick())
+        End If
         Return sText
     End Function
 
@@ -103,6 +111,30 @@ Public Class ProgramFixture
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui(Sub() oMain.Close())
         oThread.Join(10000)
+    End Sub
+End Class
+
+''' <summary>Writes to each of its writers alike.</summary>
+Public Class TeeWriter
+    Inherits IO.TextWriter
+    Private ReadOnly aWriters As IO.TextWriter()
+
+    Public Sub New(ParamArray writers As IO.TextWriter())
+        aWriters = writers
+    End Sub
+
+    Public Overrides ReadOnly Property Encoding As Text.Encoding = Text.Encoding.UTF8
+
+    Public Overrides Sub Write(c As Char)
+        For Each oWriter In aWriters
+            oWriter.Write(c)
+        Next
+    End Sub
+
+    Public Overrides Sub Write(s As String)
+        For Each oWriter In aWriters
+            oWriter.Write(s)
+        Next
     End Sub
 End Class
 
