@@ -12,8 +12,10 @@ Public Class ProgramFixture
 
     Public Sub New()
         ' The program starts in the saved language: Dutch here, so that a start in English by
-        ' default would show.
-        ValnoVia.My.MySettings.Default.CurrentLng = "nl"
+        ' default would show. A settings object of its own saves it, so that My.Settings is first
+        ' used on the program's thread, as it is in the program.
+        Dim oSettings As New ValnoVia.My.MySettings With {.CurrentLng = "nl"}
+        oSettings.Save()
         Dim oRunnerOut As IO.TextWriter = Console.Out
         ' It starts with a log file as its argument, as the CSV file link starts it.
         Dim sStartLog As String = MakeLog("start.csv", "TEMP;TAVG;TMIN;TMAX", "1;LOG;d1;20;20;19;21")
@@ -108,9 +110,15 @@ Public Class ProgramFixture
         Ui(Sub() ValnoVia.My.MyProject.Forms.FrmMain.mnuFileCloseAll.PerformClick())
     End Sub
 
+    ''' <summary>
+    ''' File > Exit must end the program and save the settings.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        Ui(Sub() oMain.Close())
-        oThread.Join(10000)
+        ValnoVia.My.MySettings.Default.OptLineMMA = True
+        Ui(Sub() ValnoVia.My.MyProject.Forms.FrmMain.mnuFileExit.PerformClick())
+        Assert.True(oThread.Join(10000), "File > Exit did not end the program")
+        ValnoVia.My.MySettings.Default.Reload()
+        Assert.True(ValnoVia.My.MySettings.Default.OptLineMMA, "the settings were not saved on exit")
     End Sub
 End Class
 
