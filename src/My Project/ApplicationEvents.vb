@@ -11,7 +11,8 @@ Namespace My
         ''' From the start on, every Console message of the program goes to the log file.
         ''' </summary>
         Private Sub MyApplication_Startup(sender As Object, e As ApplicationServices.StartupEventArgs) Handles Me.Startup
-            Console.SetOut(New IO.StreamWriter(LogFile, True) With {.AutoFlush = True})
+            ' Another running copy of the program writes to the same log, so the file stays shared.
+            Console.SetOut(New IO.StreamWriter(New IO.FileStream(LogFile, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.ReadWrite)) With {.AutoFlush = True})
             Console.WriteLine(Now.ToString("s") & " " & Info.ProductName & " " & VersionX(True) & " started")
         End Sub
     End Class
