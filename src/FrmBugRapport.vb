@@ -26,12 +26,11 @@ Public Class FrmBugRapport
 
         With My.Settings
             While txtUsername.TextLength < 5
-                ' The InputBox answer is only compared, never stored. Any changed answer,
-                ' including the empty string from Cancel, ends the click. An unchanged answer asks
-                ' again.
-                If txtUsername.Text <> InputBox("Please give a username with minimal 5 and maximal 50 characters", "Username error", txtUsername.Text) Then
-                    Return
-                End If
+                ' The answer is taken and checked again. The empty string from Cancel ends the
+                ' click.
+                Dim sUserInput As String = InputBox("Please give a username with minimal 5 and maximal 50 characters", "Username error", txtUsername.Text)
+                If sUserInput = "" Then Return
+                txtUsername.Text = sUserInput
             End While
 
             If .DBG_mail <> txtEmail.Text Then
@@ -42,10 +41,13 @@ Public Class FrmBugRapport
                 .DBG_optss = chkScreenshot.Checked
             End If
 
+            ' The stored hash belongs to the stored username, so a changed username asks for the
+            ' password again.
+            If .DBG_uname <> txtUsername.Text And .DBG_pass = mtbPassword.Text Then mtbPassword.Text = ""
             While mtbPassword.TextLength < 6
-                If mtbPassword.Text <> InputBox("Please give a password with minimal 6 and maximal 50 characters", "Password error", mtbPassword.Text) Then
-                    Return
-                End If
+                Dim sPassInput As String = InputBox("Please give a password with minimal 6 and maximal 50 characters", "Password error", mtbPassword.Text)
+                If sPassInput = "" Then Return
+                mtbPassword.Text = sPassInput
             End While
 
             ' Load puts the stored hash into the password box, so an unchanged field equals
@@ -76,12 +78,12 @@ Public Class FrmBugRapport
             End If
 
             Dim sParameters = "p=22&v=" & VersionX(True) & _
-                              "&uid=" & txtUsername.Text & _
-                              "&pw=" & My.Settings.DBG_pass
+                              "&uid=" & Uri.EscapeDataString(txtUsername.Text) & _
+                              "&pw=" & Uri.EscapeDataString(My.Settings.DBG_pass)
 
 
             Dim sResponse = Http_request(My.Settings.BugReportUrl, sParameters & _
-                              IIf(My.Settings.DBG_mail <> "", "&e=" & My.Settings.DBG_mail, "") & _
+                              IIf(My.Settings.DBG_mail <> "", "&e=" & Uri.EscapeDataString(My.Settings.DBG_mail), "") & _
                               "&b=" & Uri.EscapeDataString(txtProblem.Text), True)
 
             Dim stitle As String = ""
@@ -116,7 +118,8 @@ Public Class FrmBugRapport
                     sResponse = Http_request(My.Settings.BugReportUrl, _
                                   sParameters & "&bid=" & iBugId & "&f=" & SFileName, True, sScreenshot)
 
-                    If sResponse.LastIndexOf("File:") > -1 Then
+                    ' "File::" starts a file error, which also holds "File:".
+                    If sResponse.LastIndexOf("File:") > -1 And sResponse.LastIndexOf("File::") = -1 Then
                         stitle = "Your file has arrived"
                     ElseIf sResponse.LastIndexOf("::") > 0 Then
                         ' LastIndexOf = 0 holds only when the word occurs once, at the very start
@@ -133,7 +136,7 @@ Public Class FrmBugRapport
                     End If
                 End If
             Else
-                If sResponse.LastIndexOf("NoUid") > 0 Then
+                If sResponse.LastIndexOf("NoUid") > -1 Then
                     stitle = "Error: No user id given"
                 Else
                     stitle = "Return: " & sResponse '---to handle when something no yet known goes wrong, even if we do the best to cover all possibilities
@@ -157,7 +160,7 @@ Public Class FrmBugRapport
     Private Sub FrmBugRapport_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Closing asks for confirmation only when the description has more than 10 characters.
         If txtProblem.Text.Length > 10 Then
-            If MsgBox("Inputed data will be removed, continu?", MsgBoxStyle.Question + vbCritical + vbYesNo) = MsgBoxResult.No Then
+            If MsgBox("Inputed data will be removed, continu?", MsgBoxStyle.Question + vbYesNo) = MsgBoxResult.No Then
                 e.Cancel = True
             End If
         End If
@@ -167,7 +170,8 @@ Public Class FrmBugRapport
         Dim sNewName As String
 
         Try
-            ' The bitmap takes its size from the working area of the screen that holds this form.
+            ' The bitmap takes the place and size of the working area of the screen that holds this
+            ' form.
             Dim bounds = System.Windows.Forms.Screen.FromHandle(Me.Handle).WorkingArea
 
 
@@ -176,7 +180,7 @@ Public Class FrmBugRapport
                 bmp.SetResolution(300, 300)
 
                 Using g As Graphics = Graphics.FromImage(bmp)
-                    g.CopyFromScreen(New Point(0, 0), New Point(0, 0), bounds.Size)
+                    g.CopyFromScreen(bounds.Location, New Point(0, 0), bounds.Size)
                 End Using
 
                 ' For bug 42 at stamp 1234567890 this gives "mlv_42_1234567890.png" in the user
@@ -203,10 +207,11 @@ Public Class FrmBugRapport
 
     Private Sub BtnTestup_Click(sender As Object, e As EventArgs) Handles btnTestup.Click
         With My.Settings
-            ' The answer is stored here. Cancel returns an empty string, so the prompt repeats
-            ' until the name has at least 5 characters.
+            ' The answer is stored here. Cancel returns an empty string, which ends the click.
             While txtUsername.TextLength < 5
-                txtUsername.Text = InputBox("Please give a username with minimal 5 and maximal 50 characters", "Username error", txtUsername.Text)
+                Dim sUserInput As String = InputBox("Please give a username with minimal 5 and maximal 50 characters", "Username error", txtUsername.Text)
+                If sUserInput = "" Then Return
+                txtUsername.Text = sUserInput
             End While
 
             If .DBG_mail <> txtEmail.Text Then
@@ -217,8 +222,11 @@ Public Class FrmBugRapport
                 .DBG_optss = chkScreenshot.Checked
             End If
 
+            If .DBG_uname <> txtUsername.Text And .DBG_pass = mtbPassword.Text Then mtbPassword.Text = ""
             While mtbPassword.TextLength < 6
-                mtbPassword.Text = InputBox("Please give a password with minimal 6 and maximal 512 characters", "Password error", mtbPassword.Text)
+                Dim sPassInput As String = InputBox("Please give a password with minimal 6 and maximal 512 characters", "Password error", mtbPassword.Text)
+                If sPassInput = "" Then Return
+                mtbPassword.Text = sPassInput
             End While
 
             If .DBG_pass <> mtbPassword.Text Then
@@ -236,9 +244,9 @@ Public Class FrmBugRapport
             End If
 
             Dim sParameters = "p=22&v=" & VersionX(True) & _
-                              "&uid=" & txtUsername.Text & _
-                              "&pw=" & My.Settings.DBG_pass & _
-                              IIf(My.Settings.DBG_mail <> "", "&e=" & My.Settings.DBG_mail, "")
+                              "&uid=" & Uri.EscapeDataString(txtUsername.Text) & _
+                              "&pw=" & Uri.EscapeDataString(My.Settings.DBG_pass) & _
+                              IIf(My.Settings.DBG_mail <> "", "&e=" & Uri.EscapeDataString(My.Settings.DBG_mail), "")
 
             Dim sResponse = Http_request(My.Settings.BugReportUrl, sParameters, True)
             MsgBox(sResponse, MsgBoxStyle.Information, "Bug Rapport: User test")
@@ -252,20 +260,21 @@ Public Class FrmBugRapport
         ' Both must hold: Windows reports a network and the ping succeeds. Any ping exception
         ' counts as no connection.
         If My.Computer.Network.IsAvailable Then
-            Dim pinger As Ping = New Ping()
-            Dim reply As PingReply
+            Using pinger As Ping = New Ping()
+                Dim reply As PingReply
 
-            Try
-                reply = pinger.Send(My.Settings.PingHost)
+                Try
+                    reply = pinger.Send(My.Settings.PingHost)
 
-                If reply.Status = IPStatus.Success Then
-                    Return True
-                Else
+                    If reply.Status = IPStatus.Success Then
+                        Return True
+                    Else
+                        Return False
+                    End If
+                Catch
                     Return False
-                End If
-            Catch
-                Return False
-            End Try
+                End Try
+            End Using
         End If
         Return False
     End Function
@@ -344,10 +353,11 @@ Public Class FrmBugRapport
                             ' Each pair must contain "=". Without one, sKeyPair(1) throws and the
                             ' general Catch returns "Err: " plus the message. A repeated key is
                             ' sent once, with its values joined by commas by NameValueCollection.
+                            ' The escaped values go into the form unescaped.
                             Dim aParameters As String() = sParameters.Split("&")
                             For xx0 As Integer = 0 To aParameters.Length - 1
                                 Dim sKeyPair As String() = aParameters(xx0).Split("=")
-                                nvColl.Add(sKeyPair(0), sKeyPair(1))
+                                nvColl.Add(sKeyPair(0), System.Uri.UnescapeDataString(sKeyPair(1)))
                             Next
 
                             Dim sLinkTemplate As String = "Content-Disposition: form-data; name=""{0}""" + Environment.NewLine + Environment.NewLine + "{1}"
@@ -425,6 +435,7 @@ Public Class FrmBugRapport
                 Exit Do
 
             Catch ex As IOException
+                sResultBody = "Err: " & ex.Message
                 Exit Do
 
             Catch ex As System.Security.SecurityException
@@ -434,13 +445,12 @@ Public Class FrmBugRapport
 
                 'Handle response errors
                 If ex.Response IsNot Nothing Then
-                    ' The error body is opened but not read into the result. The call ends after
-                    ' this attempt.
+                    ' The error body becomes the result. The call ends after this attempt.
                     If ex.Response.ContentLength <> 0 Then
 
                         Using errStream As Stream = ex.Response.GetResponseStream()
                             Using SRresponse As New StreamReader(errStream)
-
+                                sResultBody = SRresponse.ReadToEnd()
                             End Using
                         End Using
                     End If

@@ -29,6 +29,9 @@ Public Class frmBugRapport
             End While
             If .DBG_mail <> Me.txtEmail.Text Then .DBG_mail = Me.txtEmail.Text
             If .DBG_optss <> Me.chkScreenshot.Checked Then .DBG_optss = Me.chkScreenshot.Checked
+            ' The stored hash belongs to the stored username, so a changed username asks for the
+            ' password again.
+            If .DBG_uname <> Me.txtUsername.Text And .DBG_pass = Me.mtbPassword.Text Then Me.mtbPassword.Text = ""
             While Me.mtbPassword.TextLength < 6
                 Dim sPassInput As String = InputBox("Please give a password with minimal 6 and maximal 50 characters", "Password error", Me.mtbPassword.Text)
                 If sPassInput = "" Then Return
@@ -52,7 +55,7 @@ Public Class frmBugRapport
             sParameters &= "&uid=" & Uri.EscapeDataString(Me.txtUsername.Text) & "&pw=" & Uri.EscapeDataString(My.Settings.DBG_pass)
             Dim sResponse As String
             Dim sReply As String
-            sResponse = http_request("http://www.support.example/bug_report.php", sParameters & IIf(My.Settings.DBG_mail <> "", "&e=" & Uri.EscapeDataString(My.Settings.DBG_mail), "") & "&b=" & Uri.EscapeDataString(Me.txtProblem.Text), True)
+            sResponse = http_request("https://www.support.example/bug_report.php", sParameters & IIf(My.Settings.DBG_mail <> "", "&e=" & Uri.EscapeDataString(My.Settings.DBG_mail), "") & "&b=" & Uri.EscapeDataString(Me.txtProblem.Text), True)
             If sResponse.LastIndexOf("SuccesFull") > -1 Then
                 bAlertError = False
                 sReply = "Your feedback is saved and will be looked at in the near future."
@@ -65,8 +68,9 @@ Public Class frmBugRapport
                     sfFile = TakeScreenShot()
                     Dim sFileNoPath As String = sfFile.Substring(sfFile.LastIndexOf("\") + 1)
                     Me.WindowState = FormWindowState.Normal
-                    sResponse = http_request("http://www.support.example/bug_report.php", $"{sParameters}&bid={iBugId}&f={Uri.EscapeDataString(sFileNoPath)}", True, sfFile)
-                    If sResponse.LastIndexOf("File:") > -1 Then
+                    sResponse = http_request("https://www.support.example/bug_report.php", $"{sParameters}&bid={iBugId}&f={Uri.EscapeDataString(sFileNoPath)}", True, sfFile)
+                    ' "File::" starts a file error, which also holds "File:".
+                    If sResponse.LastIndexOf("File:") > -1 And sResponse.LastIndexOf("File::") = -1 Then
                         sReply = "Your file has arrived"
                     ElseIf sResponse.LastIndexOf("::") > 0 Then
                         If sResponse.LastIndexOf("File") = 0 Then
@@ -80,7 +84,7 @@ Public Class frmBugRapport
                         Throw New Exception(sResponse)
                     End If
                 End If
-            ElseIf sResponse.LastIndexOf("NoUid") > 0 Then
+            ElseIf sResponse.LastIndexOf("NoUid") > -1 Then
                 sReply = "Error: No user id given"
             Else
                 sReply = "Return: " & sResponse
@@ -102,7 +106,7 @@ Public Class frmBugRapport
     Private Sub frmBugRapport_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         'check if something has been typed inside 'buid rapport' and ask what to do if typed
         If Me.txtProblem.Text.Length > 10 Then
-            If MsgBox("Inputed data will be removed, continu?", MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then e.Cancel = 1
+            If MsgBox("Inputed data will be removed, continu?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then e.Cancel = 1
         End If
     End Sub
 
@@ -120,7 +124,7 @@ Public Class frmBugRapport
                 Using grfx As Graphics = Graphics.FromImage(bmp)
 
                     'Stores screenshot of desktop working area
-                    grfx.CopyFromScreen(New System.Drawing.Point(0, 0), New System.Drawing.Point(0, 0), result.Size)
+                    grfx.CopyFromScreen(result.Location, New System.Drawing.Point(0, 0), result.Size)
                 End Using
                 'Saves screenshot
                 Dim sFileName As String = Application.UserAppDataPath & "\mlv_" & iBugId & "_" & UnixTimeStamp() & ".png"
@@ -145,12 +149,17 @@ Public Class frmBugRapport
     Private Sub btnTestup_Click(sender As Object, e As EventArgs) Handles btnTestup.Click
         With My.Settings
             While Me.txtUsername.TextLength < 5
-                Me.txtUsername.Text = InputBox("Please give a username with minimal 5 and maximal 50 characters", "Username error", Me.txtUsername.Text)
+                Dim sUserInput As String = InputBox("Please give a username with minimal 5 and maximal 50 characters", "Username error", Me.txtUsername.Text)
+                If sUserInput = "" Then Return
+                Me.txtUsername.Text = sUserInput
             End While
             If .DBG_mail <> Me.txtEmail.Text Then .DBG_mail = Me.txtEmail.Text
             If .DBG_optss <> Me.chkScreenshot.Checked Then .DBG_optss = Me.chkScreenshot.Checked
+            If .DBG_uname <> Me.txtUsername.Text And .DBG_pass = Me.mtbPassword.Text Then Me.mtbPassword.Text = ""
             While Me.mtbPassword.TextLength < 6
-                Me.mtbPassword.Text = InputBox("Please give a password with minimal 6 and maximal 512 characters", "Password error", Me.mtbPassword.Text)
+                Dim sPassInput As String = InputBox("Please give a password with minimal 6 and maximal 512 characters", "Password error", Me.mtbPassword.Text)
+                If sPassInput = "" Then Return
+                Me.mtbPassword.Text = sPassInput
             End While
             If .DBG_pass <> Me.mtbPassword.Text Then .DBG_pass = GetSHA512Hash(Me.mtbPassword.Text & Me.txtUsername.Text)
             If .DBG_uname <> Me.txtUsername.Text Then .DBG_uname = Me.txtUsername.Text
@@ -161,7 +170,7 @@ Public Class frmBugRapport
             Dim sParameters As String = "p=22&v=" & VersionX(True)
             sParameters &= "&uid=" & Uri.EscapeDataString(Me.txtUsername.Text) & "&pw=" & Uri.EscapeDataString(My.Settings.DBG_pass)
             sParameters &= IIf(My.Settings.DBG_mail <> "", "&e=" & Uri.EscapeDataString(My.Settings.DBG_mail), "")
-            Dim sResponse As String = http_request("http://www.support.example/bug_report.php", sParameters, True)
+            Dim sResponse As String = http_request("https://www.support.example/bug_report.php", sParameters, True)
             MsgBox(sResponse, MsgBoxStyle.Information, "Bug Rapport: User test")
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Bug Rapport: User test")
@@ -170,18 +179,19 @@ Public Class frmBugRapport
 
     Private Function CheckConnection() As Boolean
         If My.Computer.Network.IsAvailable Then
-            Dim ping As New Ping
-            Dim pingReply As PingReply
-            Try
-                pingReply = ping.Send("ping.example")
-                If pingReply.Status = System.Net.NetworkInformation.IPStatus.Success Then
-                    Return True
-                Else
+            Using ping As New Ping
+                Dim pingReply As PingReply
+                Try
+                    pingReply = ping.Send("ping.example")
+                    If pingReply.Status = System.Net.NetworkInformation.IPStatus.Success Then
+                        Return True
+                    Else
+                        Return False
+                    End If
+                Catch
                     Return False
-                End If
-            Catch
-                Return False
-            End Try
+                End Try
+            End Using
         Else
             Return False
         End If
@@ -306,6 +316,7 @@ Public Class frmBugRapport
                 request = Nothing
                 Exit While
             Catch ex As IOException
+                http_request = "Err: " & ex.Message
                 Exit While
             Catch ex As SecurityException
                 ' Permissions Error
@@ -316,6 +327,7 @@ Public Class frmBugRapport
                     If ex.Response.ContentLength <> 0 Then
                         Using stream As Stream = ex.Response.GetResponseStream()
                             Using reader As StreamReader = New StreamReader(stream)
+                                http_request = reader.ReadToEnd()
                             End Using
                         End Using
                     End If

@@ -12,14 +12,41 @@ Public Class HelpTests
     Private oServer As Net.HttpListener
 
     Private Sub StartServer(sNewest As String)
+        oServer = BugServer.BugServer.Start(PointSettingsAtFreePort(), sStore, sNewest)
+    End Sub
+
+    ''' <summary>Points the settings at a free port on this machine and returns it.</summary>
+    Private Shared Function PointSettingsAtFreePort() As Integer
         Dim oPort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         oPort.Start()
         Dim iPort As Integer = CType(oPort.LocalEndpoint, Net.IPEndPoint).Port
         oPort.Stop()
-        oServer = BugServer.BugServer.Start(iPort, sStore, sNewest)
         MySettings.Default("BugReportUrl") = "http://localhost:" & iPort & "/bug_report.php"
         MySettings.Default("UpdateUrl") = "http://localhost:" & iPort & "/update.php"
         MySettings.Default("PingHost") = "localhost"
+        Return iPort
+    End Function
+
+    ''' <summary>A server that answers the requests in turn with the given replies.</summary>
+    Private Sub StartReplying(ParamArray sReplies As String())
+        oServer = New Net.HttpListener
+        oServer.Prefixes.Add("http://localhost:" & PointSettingsAtFreePort() & "/")
+        oServer.Start()
+        Dim oListener As Net.HttpListener = oServer
+        Dim oThread As New Threading.Thread(
+            Sub()
+                Try
+                    For Each sReply As String In sReplies
+                        Dim oContext As Net.HttpListenerContext = oListener.GetContext()
+                        oContext.Request.InputStream.CopyTo(IO.Stream.Null)
+                        Dim aReply As Byte() = Text.Encoding.UTF8.GetBytes(sReply)
+                        oContext.Response.OutputStream.Write(aReply, 0, aReply.Length)
+                        oContext.Response.Close()
+                    Next
+                Catch ex As Net.HttpListenerException
+                End Try
+            End Sub) With {.IsBackground = True}
+        oThread.Start()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -56,6 +83,31 @@ Public Class HelpTests
         Assert.Equal({"uid=reporter", "e=tester@example.org", "v=" & ValnoVia.VersionX(True), "b=Legend hides the chart"}, IO.File.ReadAllLines(IO.Path.Combine(sStore, "report_1.txt")))
         Dim aPng As Byte() = IO.File.ReadAllBytes(IO.Directory.GetFiles(sStore, "upload_1_mlv_1_*.png").Single)
         Assert.Equal({&H89, &H50, &H4E, &H47}, aPng.Take(4).Select(Function(b) CInt(b)))
+    End Sub
+
+    <Fact>
+    Public Sub FailedScreenshotUploadIsShownAsFileError()
+        StartReplying("SuccesFull #7", "File::Could not store the file")
+        FillReport("reporter", "secret1", "Legend hides the chart", True)
+        Dim sShown As String = Send()
+        Assert.Contains("File Error: Could not store the file", sShown)
+        Assert.DoesNotContain("Your file has arrived", sShown)
+        Assert.Equal(7, Ui(Function() MyProject.Forms.FrmBugRapport.iBugId))
+    End Sub
+
+    <Fact>
+    Public Sub ChangedUsernameAsksForThePasswordAgain()
+        StartServer("1.0")
+        FillReport("firstuser", "secret6", "first report", False)
+        Assert.Contains("Your feedback is saved", Send())
+        ' Opened again, the password box holds the hash stored for the first user.
+        Ui(Sub() MyProject.Forms.FrmBugRapport.Close())
+        Ui(Sub() MyProject.Forms.FrmMain.mnuHelpBug.PerformClick())
+        Ui(Sub() MyProject.Forms.FrmBugRapport.txtUsername.Text = "seconduser")
+        Ui(Sub() MyProject.Forms.FrmBugRapport.txtProblem.Text = "second report")
+        Assert.Contains("Please give a password", Send())
+        Assert.Single(IO.Directory.GetFiles(sStore, "report_*.txt"))
+        Ui(Sub() MyProject.Forms.FrmBugRapport.txtProblem.Text = "")
     End Sub
 
     <Fact>
