@@ -164,8 +164,8 @@ Public Class FrmGraph
         With Chart1
             .Top = 0
             .Left = 0
-            .Height = Size.Height
-            .Width = Size.Width
+            .Height = ClientSize.Height
+            .Width = ClientSize.Width
         End With
         Text = CsvLogFile.Replace(".csv", "").Replace(".CSV", "").Substring(CsvLogFile.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
         ' The check state comes from OptMMA, and MnuOptHideMinMax_Click keeps the two in step.
@@ -182,18 +182,18 @@ Public Class FrmGraph
     End Sub
 
     ''' <summary>
-    ''' The chart fills the form except for the visible side buttons. With a width of 725 and both
-    ''' buttons 35 wide, the chart gets Left 35 and Width 655.
+    ''' The chart fills the client area except for the visible side buttons. With a client width of
+    ''' 725 and both buttons 35 wide, the chart gets Left 35 and Width 655.
     ''' </summary>
     Private Sub FrmGraph_Resize(sender As Object, e As EventArgs) Handles Me.Resize
         Try
             Chart1.Top = 0
-            Chart1.Height = Me.Size.Height
+            Chart1.Height = Me.ClientSize.Height
             If btnPrev.Visible Then
-                Chart1.Width = Me.Size.Width - btnPrev.Width
+                Chart1.Width = Me.ClientSize.Width - btnPrev.Width
                 Chart1.Left = btnPrev.Width
             Else
-                Chart1.Width = Me.Size.Width
+                Chart1.Width = Me.ClientSize.Width
                 Chart1.Left = 0
             End If
             With Chart1
@@ -214,10 +214,9 @@ Public Class FrmGraph
                 If Not .tslblX.Visible Then .tslblX.Visible = True
                 ' Points are added without X values, so the chart places them at 1, 2, 3 and so
                 ' on. Subtracting 1 gives the list index; a cursor at position 5 reads
-                ' sDateTime(4). The position is read before the cursor is moved to the mouse, so
-                ' the values shown belong to the previous mouse position.
-                iXPos = Chart1.ChartAreas(0).CursorX.Position - 1
+                ' sDateTime(4). The position is read after the cursor is moved to the mouse.
                 Chart1.ChartAreas(0).CursorX.SetCursorPixelPosition(New Point(e.X, e.Y), True)
+                iXPos = Chart1.ChartAreas(0).CursorX.Position - 1
                 ' Outside the data range nothing is updated, and the labels keep their last text.
                 If iXPos < 0 OrElse iXPos >= sDateTime.Count Then Exit Sub
 
@@ -333,11 +332,12 @@ Public Class FrmGraph
 
     ''' <summary>
     ''' Fields 0, 1 and 2 are always taken as index, type and date-time. A column listed in the
-    ''' group but missing from the header gives "". A line shorter than a mapped column index ends
-    ''' in the catch, and lists already filled for that line keep their entry.
+    ''' group but missing from the header gives "". A line shorter than the header is left out
+    ''' whole, so every list keeps one entry per line.
     ''' </summary>
     Private Sub Parse_Fields(sStream() As String, Place As Integer)
         Try
+            If ColumnIndices.Values.Any(Function(iCol) iCol >= sStream.Length) Then Exit Sub
             ' We gaan uit van dat de gegevens in de volgende kolommen staan :
 
             sIndex.Add(sStream(0))
@@ -457,10 +457,10 @@ Public Class FrmGraph
         If RenderBusy Then Exit Sub
         RenderBusy = True
         With Chart1
-            .Series.Clear()
             For Each s As DataVisualization.Charting.Series In .Series
                 s.Dispose()
             Next
+            .Series.Clear()
             .ChartAreas.Clear()
 
             'Instellingen ChartArea
@@ -900,7 +900,7 @@ Public Class FrmGraph
     Private Sub MnuOptHideMinMax_Click(sender As Object, e As EventArgs) Handles mnuOptHideMinMax.Click
         ' CheckOnClick has already flipped the menu check. This keeps OptMMA in step with it, and
         ' Render reads the menu check, not the setting.
-        If My.Settings.OptMMA Then
+        If Not mnuOptHideMinMax.Checked Then
             My.Settings.OptMMA = False
         Else
             My.Settings.OptMMA = True
@@ -968,10 +968,14 @@ Public Class FrmGraph
             While BgwLoader.IsBusy
                 Threading.Thread.Sleep(50)
             End While
-            Me.Invoke(
-                Sub()
-                    Render()
-                End Sub)
+            Try
+                Me.Invoke(
+                    Sub()
+                        Render()
+                    End Sub)
+            Catch ex As InvalidOperationException
+                ' The form was closed while loading: there is nothing left to draw.
+            End Try
         End Sub)
         ' As a background thread it does not keep the process alive after the main form closes.
         t.IsBackground = True
@@ -989,7 +993,7 @@ Public Class FrmGraph
                 Dim sStream As String = fs.ReadLine()
                 ' Only lines with at least two fields get past this check, because field 1 holds
                 ' the line type.
-                Dim sValue() As String = sStream.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
+                Dim sValue() As String = sStream.Split(New Char() {";"c}, StringSplitOptions.None)
                 If sValue.Length < 2 Then
                     Continue Do
                 End If

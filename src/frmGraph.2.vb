@@ -76,17 +76,17 @@ Public Class frmGraph
     End Sub
 
     ''' <summary>
-    ''' The chart fills the form between the visible side buttons. Example: a form 544 wide with
-    ''' both 26-wide buttons gives a chart 492 wide starting at 26.
+    ''' The chart fills the client area between the visible side buttons. Example: a client area
+    ''' 544 wide with both 26-wide buttons gives a chart 492 wide starting at 26.
     ''' </summary>
     Private Sub frmGraph_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
         Chart1.Top = 0
-        Chart1.Height = Me.Size.Height
+        Chart1.Height = Me.ClientSize.Height
         If btnPrev.Visible Then
-            Chart1.Width = Me.Size.Width - btnPrev.Width
+            Chart1.Width = Me.ClientSize.Width - btnPrev.Width
             Chart1.Left = btnPrev.Width
         Else
-            Chart1.Width = Me.Size.Width
+            Chart1.Width = Me.ClientSize.Width
             Chart1.Left = 0
         End If
         Chart1.Width -= (If(btnNext.Visible, btnNext.Width, 0))
@@ -103,10 +103,10 @@ Public Class frmGraph
             clickedPoint = New Point(e.X, e.Y)
             ' Points are added without X values, so point i sits at X = i + 1, and subtracting 1
             ' gives the row index. Example: a cursor at 5 reads row 4 of every array. The index is
-            ' taken before the cursor is moved to the mouse position on the next line, and
-            ' assigning the Double to a Long rounds it.
-            xpnt = Chart1.ChartAreas(0).CursorX.Position - 1
+            ' taken after the cursor is moved to the mouse position, and assigning the Double to a
+            ' Long rounds it.
             Chart1.ChartAreas(0).CursorX.SetCursorPixelPosition(clickedPoint, True)
+            xpnt = Chart1.ChartAreas(0).CursorX.Position - 1
             frmMain.tslblX.Text = String.Concat(frmMain.tslblX.ToolTipText, ": ", sDateTime(xpnt))
             For Each ser As DataVisualization.Charting.Series In Chart1.Series
                 ' Render adds one point per row to every series, so any in-range xpnt exists in
@@ -397,16 +397,16 @@ Public Class frmGraph
             If bGroup(5) Then
                 'TOT1;DELTA1
                 TOT1(sIndex.Length - 1) = sStream(iStream + 1)
-                DELTA1(sIndex.Length - 1) = sStream(iStream + 2)
+                DELTA1(sIndex.Length - 1) = sStream(iStream + If(bGroup(6), 3, 2))
                 iStream += 2
             End If
             ' A counter group has its own DELTA column only when the matching totalizer group is
-            ' absent. When both are present, DELTA1 comes from the totalizer's second column and
-            ' no extra column follows CNT1. Counters 2 to 4 follow the same rule, and the offsets
-            ' of every later group depend on it.
+            ' absent. When both are present the order is TOT1;CNT1;DELTA1, so CNT1 is the group's
+            ' second column and DELTA1 its third, and no extra column follows. Counters 2 to 4
+            ' follow the same rule, and the offsets of every later group depend on it.
             If bGroup(6) Then
                 'CNT1("DELTA1")
-                CNT1(sIndex.Length - 1) = sStream(iStream + 1)
+                CNT1(sIndex.Length - 1) = sStream(iStream + If(bGroup(5), 0, 1))
                 iStream += 1
                 'Only set when Group 5 is not selected!!
                 If Not bGroup(5) Then
@@ -422,12 +422,12 @@ Public Class frmGraph
             If bGroup(8) Then
                 'TOT2;DELTA2
                 TOT2(sIndex.Length - 1) = sStream(iStream + 1)
-                DELTA2(sIndex.Length - 1) = sStream(iStream + 2)
+                DELTA2(sIndex.Length - 1) = sStream(iStream + If(bGroup(9), 3, 2))
                 iStream += 2
             End If
             If bGroup(9) Then
                 'CNT2("DELTA2")
-                CNT2(sIndex.Length - 1) = sStream(iStream + 1)
+                CNT2(sIndex.Length - 1) = sStream(iStream + If(bGroup(8), 0, 1))
                 iStream += 1
                 'Only set when Group 8 is not selected!!
                 If Not bGroup(8) Then
@@ -443,12 +443,12 @@ Public Class frmGraph
             If bGroup(11) Then
                 'TOT3;DELTA3
                 TOT3(sIndex.Length - 1) = sStream(iStream + 1)
-                DELTA3(sIndex.Length - 1) = sStream(iStream + 2)
+                DELTA3(sIndex.Length - 1) = sStream(iStream + If(bGroup(12), 3, 2))
                 iStream += 2
             End If
             If bGroup(12) Then
                 'CNT3("DELTA3")
-                CNT3(sIndex.Length - 1) = sStream(iStream + 1)
+                CNT3(sIndex.Length - 1) = sStream(iStream + If(bGroup(11), 0, 1))
                 iStream += 1
                 'Only set when Group 11 is not selected!!
                 If Not bGroup(11) Then
@@ -464,12 +464,12 @@ Public Class frmGraph
             If bGroup(14) Then
                 'TOT4;DELTA4
                 TOT4(sIndex.Length - 1) = sStream(iStream + 1)
-                DELTA4(sIndex.Length - 1) = sStream(iStream + 2)
+                DELTA4(sIndex.Length - 1) = sStream(iStream + If(bGroup(15), 3, 2))
                 iStream += 2
             End If
             If bGroup(15) Then
                 'CNT4("DELTA4")
-                CNT4(sIndex.Length - 1) = sStream(iStream + 1)
+                CNT4(sIndex.Length - 1) = sStream(iStream + If(bGroup(14), 0, 1))
                 iStream += 1
                 'Only set when Group 14 is not selected!!
                 If Not bGroup(14) Then
@@ -509,201 +509,203 @@ Public Class frmGraph
     ''' Activated calls this on each activation.
     ''' </summary>
     Private Sub Render()
-        With Chart1
-            .Series.Clear()
-            .ChartAreas.Clear()
-            ' Series are bound to the area by this name, so it must match the "ChartArea1" strings
-            ' below.
-            .ChartAreas.Add("ChartArea1")
-            With .ChartAreas(0)
-                .Position.Auto = False
-                .Position.X = 0.0!
-                .Position.Width = 99.0!
-                .Position.Y = 5.0!
-                .Position.Height = 90.0!
-                .AxisX.Interval = 5
-                ' sIndex(0) must convert to Double. This line is outside the Try, so a failure
-                ' here goes to the caller.
-                .AxisX.IntervalOffset = CType(sIndex(0), Double)
-                .AxisX.IsStartedFromZero = True
-                .AxisX.IsMarginVisible = False
-                .AxisX.LabelAutoFitStyle = DataVisualization.Charting.LabelAutoFitStyles.LabelsAngleStep90
-                .AxisX.Title = OtherText(1)
-                .AxisY.Title = OtherText(2)
-                .CursorX.IsUserEnabled = True
-                .CursorX.IsUserSelectionEnabled = True
-                .CursorX.LineColor = Color.Red
-                .CursorX.LineWidth = 1
-                .CursorX.LineDashStyle = DataVisualization.Charting.ChartDashStyle.Solid
-                .CursorX.AutoScroll = True
-            End With
-            If bGroup(0) And mnuGroupsG1.Checked Then
-                'Render
-                .Series.Add("Dig IN 1") : .Series("Dig IN 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Dig IN 1").ChartArea = "ChartArea1"
-                .Series.Add("Dig IN 2") : .Series("Dig IN 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Dig IN 2").ChartArea = "ChartArea1"
-                .Series.Add("Dig IN 3") : .Series("Dig IN 3").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Dig IN 3").ChartArea = "ChartArea1"
-                .Series.Add("Dig IN 4") : .Series("Dig IN 4").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Dig IN 4").ChartArea = "ChartArea1"
-                .Series.Add("Out 1") : .Series("Out 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Out 1").ChartArea = "ChartArea1"
-                .Series.Add("Out 2") : .Series("Out 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Out 2").ChartArea = "ChartArea1"
-                .Series.Add("V Bat") : .Series("V Bat").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("V Bat").ChartArea = "ChartArea1"
-                .Series.Add("Pow") : .Series("Pow").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Pow").ChartArea = "ChartArea1"
-            End If
-            If bGroup(1) And mnuGroupsG2.Checked Then
-                .Series.Add("Temp") : .Series("Temp").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Temp").ChartArea = "ChartArea1"
-                If Not mnuOptHideMinMax.Checked Then
-                    .Series.Add("Temp Avg") : .Series("Temp Avg").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Temp Avg").ChartArea = "ChartArea1"
-                    .Series.Add("Temp Min") : .Series("Temp Min").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Temp Min").ChartArea = "ChartArea1"
-                    .Series.Add("Temp Max") : .Series("Temp Max").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Temp Max").ChartArea = "ChartArea1"
+        SyncLock oRowLock
+            With Chart1
+                .Series.Clear()
+                .ChartAreas.Clear()
+                ' Series are bound to the area by this name, so it must match the "ChartArea1" strings
+                ' below.
+                .ChartAreas.Add("ChartArea1")
+                With .ChartAreas(0)
+                    .Position.Auto = False
+                    .Position.X = 0.0!
+                    .Position.Width = 99.0!
+                    .Position.Y = 5.0!
+                    .Position.Height = 90.0!
+                    .AxisX.Interval = 5
+                    ' sIndex(0) must convert to Double. This line is outside the Try, so a failure
+                    ' here goes to the caller.
+                    .AxisX.IntervalOffset = CType(sIndex(0), Double)
+                    .AxisX.IsStartedFromZero = True
+                    .AxisX.IsMarginVisible = False
+                    .AxisX.LabelAutoFitStyle = DataVisualization.Charting.LabelAutoFitStyles.LabelsAngleStep90
+                    .AxisX.Title = OtherText(1)
+                    .AxisY.Title = OtherText(2)
+                    .CursorX.IsUserEnabled = True
+                    .CursorX.IsUserSelectionEnabled = True
+                    .CursorX.LineColor = Color.Red
+                    .CursorX.LineWidth = 1
+                    .CursorX.LineDashStyle = DataVisualization.Charting.ChartDashStyle.Solid
+                    .CursorX.AutoScroll = True
+                End With
+                If bGroup(0) And mnuGroupsG1.Checked Then
+                    'Render
+                    .Series.Add("Dig IN 1") : .Series("Dig IN 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Dig IN 1").ChartArea = "ChartArea1"
+                    .Series.Add("Dig IN 2") : .Series("Dig IN 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Dig IN 2").ChartArea = "ChartArea1"
+                    .Series.Add("Dig IN 3") : .Series("Dig IN 3").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Dig IN 3").ChartArea = "ChartArea1"
+                    .Series.Add("Dig IN 4") : .Series("Dig IN 4").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Dig IN 4").ChartArea = "ChartArea1"
+                    .Series.Add("Out 1") : .Series("Out 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Out 1").ChartArea = "ChartArea1"
+                    .Series.Add("Out 2") : .Series("Out 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Out 2").ChartArea = "ChartArea1"
+                    .Series.Add("V Bat") : .Series("V Bat").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("V Bat").ChartArea = "ChartArea1"
+                    .Series.Add("Pow") : .Series("Pow").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Pow").ChartArea = "ChartArea1"
                 End If
-            End If
-            If bGroup(2) And mnuGroupsG3.Checked Then
-                .Series.Add("Analog 1") : .Series("Analog 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 1").ChartArea = "ChartArea1"
-                If Not mnuOptHideMinMax.Checked Then
-                    .Series.Add("Analog 1 Avg") : .Series("Analog 1 Avg").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 1 Avg").ChartArea = "ChartArea1"
-                    .Series.Add("Analog 1 Min") : .Series("Analog 1 Min").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 1 Min").ChartArea = "ChartArea1"
-                    .Series.Add("Analog 1 Max") : .Series("Analog 1 Max").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 1 Max").ChartArea = "ChartArea1"
+                If bGroup(1) And mnuGroupsG2.Checked Then
+                    .Series.Add("Temp") : .Series("Temp").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Temp").ChartArea = "ChartArea1"
+                    If Not mnuOptHideMinMax.Checked Then
+                        .Series.Add("Temp Avg") : .Series("Temp Avg").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Temp Avg").ChartArea = "ChartArea1"
+                        .Series.Add("Temp Min") : .Series("Temp Min").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Temp Min").ChartArea = "ChartArea1"
+                        .Series.Add("Temp Max") : .Series("Temp Max").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Temp Max").ChartArea = "ChartArea1"
+                    End If
                 End If
-            End If
-            If bGroup(3) And mnuGroupsG4.Checked Then
-                .Series.Add("Analog 2") : .Series("Analog 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 2").ChartArea = "ChartArea1"
-                If Not mnuOptHideMinMax.Checked Then
-                    .Series.Add("Analog 2 Avg") : .Series("Analog 2 Avg").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 2 Avg").ChartArea = "ChartArea1"
-                    .Series.Add("Analog 2 Min") : .Series("Analog 2 Min").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 2 Min").ChartArea = "ChartArea1"
-                    .Series.Add("Analog 2 Max") : .Series("Analog 2 Max").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 2 Max").ChartArea = "ChartArea1"
+                If bGroup(2) And mnuGroupsG3.Checked Then
+                    .Series.Add("Analog 1") : .Series("Analog 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 1").ChartArea = "ChartArea1"
+                    If Not mnuOptHideMinMax.Checked Then
+                        .Series.Add("Analog 1 Avg") : .Series("Analog 1 Avg").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 1 Avg").ChartArea = "ChartArea1"
+                        .Series.Add("Analog 1 Min") : .Series("Analog 1 Min").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 1 Min").ChartArea = "ChartArea1"
+                        .Series.Add("Analog 1 Max") : .Series("Analog 1 Max").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 1 Max").ChartArea = "ChartArea1"
+                    End If
                 End If
-            End If
-            If bGroup(5) And mnuGroupsG6.Checked Then
-                .Series.Add("Totalizer 1") : .Series("Totalizer 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Totalizer 1").ChartArea = "ChartArea1"
-                .Series.Add("Delta 1") : .Series("Delta 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 1").ChartArea = "ChartArea1"
-            End If
-            If bGroup(6) And mnuGroupsG7.Checked Then
-                .Series.Add("Counter 1") : .Series("Counter 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Counter 1").ChartArea = "ChartArea1"
-                ' Series names must be unique within the chart, so "Delta 1" is added here only
-                ' when the totalizer block did not add it. Not binds tighter than And here, so the
-                ' totalizer group must be both absent and unticked. Counters 2 to 4 repeat this.
-                If Not bGroup(5) And Not mnuGroupsG6.Checked Then .Series.Add("Delta 1") : .Series("Delta 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 1").ChartArea = "ChartArea1"
-            End If
-            If bGroup(8) And mnuGroupsG9.Checked Then
-                .Series.Add("Totalizer 2") : .Series("Totalizer 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Totalizer 2").ChartArea = "ChartArea1"
-                .Series.Add("Delta 2") : .Series("Delta 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 2").ChartArea = "ChartArea1"
-            End If
-            If bGroup(9) And mnuGroupsG10.Checked Then
-                .Series.Add("Counter 2") : .Series("Counter 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Counter 2").ChartArea = "ChartArea1"
-                If Not bGroup(8) And Not mnuGroupsG9.Checked Then .Series.Add("Delta 2") : .Series("Delta 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 2").ChartArea = "ChartArea1"
-            End If
-            If bGroup(11) And mnuGroupsG12.Checked Then
-                .Series.Add("Totalizer 3") : .Series("Totalizer 3").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Totalizer 3").ChartArea = "ChartArea1"
-                .Series.Add("Delta 3") : .Series("Delta 3").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 3").ChartArea = "ChartArea1"
-            End If
-            If bGroup(12) And mnuGroupsG13.Checked Then
-                .Series.Add("Counter 3") : .Series("Counter 3").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Counter 3").ChartArea = "ChartArea1"
-                If Not bGroup(11) And Not mnuGroupsG12.Checked Then .Series.Add("Delta 3") : .Series("Delta 3").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 3").ChartArea = "ChartArea1"
-            End If
-            If bGroup(14) And mnuGroupsG15.Checked Then
-                .Series.Add("Totalizer 4") : .Series("Totalizer 4").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Totalizer 4").ChartArea = "ChartArea1"
-                .Series.Add("Delta 4") : .Series("Delta 4").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 4").ChartArea = "ChartArea1"
-            End If
-            If bGroup(15) And mnuGroupsG16.Checked Then
-                .Series.Add("Counter 4") : .Series("Counter 4").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Counter 4").ChartArea = "ChartArea1"
-                If Not bGroup(14) And Not mnuGroupsG15.Checked Then .Series.Add("Delta 4") : .Series("Delta 4").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 4").ChartArea = "ChartArea1"
-            End If
-            If bGroup(16) And mnuGroupsG17.Checked Then
-                .Series.Add("GSM") : .Series("GSM").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("GSM").ChartArea = "ChartArea1"
-            End If
-            If bGroup(17) And mnuGroupsG18.Checked Then
-                .Series.Add("GPS") : .Series("GPS").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("GPS").ChartArea = "ChartArea1"
-            End If
-            If bGroup(18) And mnuGroupsG19.Checked Then
-                .Series.Add("Radio") : .Series("Radio").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Radio").ChartArea = "ChartArea1"
-            End If
+                If bGroup(3) And mnuGroupsG4.Checked Then
+                    .Series.Add("Analog 2") : .Series("Analog 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 2").ChartArea = "ChartArea1"
+                    If Not mnuOptHideMinMax.Checked Then
+                        .Series.Add("Analog 2 Avg") : .Series("Analog 2 Avg").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 2 Avg").ChartArea = "ChartArea1"
+                        .Series.Add("Analog 2 Min") : .Series("Analog 2 Min").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 2 Min").ChartArea = "ChartArea1"
+                        .Series.Add("Analog 2 Max") : .Series("Analog 2 Max").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Analog 2 Max").ChartArea = "ChartArea1"
+                    End If
+                End If
+                If bGroup(5) And mnuGroupsG6.Checked Then
+                    .Series.Add("Totalizer 1") : .Series("Totalizer 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Totalizer 1").ChartArea = "ChartArea1"
+                    .Series.Add("Delta 1") : .Series("Delta 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 1").ChartArea = "ChartArea1"
+                End If
+                If bGroup(6) And mnuGroupsG7.Checked Then
+                    .Series.Add("Counter 1") : .Series("Counter 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Counter 1").ChartArea = "ChartArea1"
+                    ' Series names must be unique within the chart, so "Delta 1" is added here only
+                    ' when the totalizer block did not add it. Not binds tighter than And here, so the
+                    ' totalizer group must be both absent and unticked. Counters 2 to 4 repeat this.
+                    If Not bGroup(5) And Not mnuGroupsG6.Checked Then .Series.Add("Delta 1") : .Series("Delta 1").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 1").ChartArea = "ChartArea1"
+                End If
+                If bGroup(8) And mnuGroupsG9.Checked Then
+                    .Series.Add("Totalizer 2") : .Series("Totalizer 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Totalizer 2").ChartArea = "ChartArea1"
+                    .Series.Add("Delta 2") : .Series("Delta 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 2").ChartArea = "ChartArea1"
+                End If
+                If bGroup(9) And mnuGroupsG10.Checked Then
+                    .Series.Add("Counter 2") : .Series("Counter 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Counter 2").ChartArea = "ChartArea1"
+                    If Not bGroup(8) And Not mnuGroupsG9.Checked Then .Series.Add("Delta 2") : .Series("Delta 2").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 2").ChartArea = "ChartArea1"
+                End If
+                If bGroup(11) And mnuGroupsG12.Checked Then
+                    .Series.Add("Totalizer 3") : .Series("Totalizer 3").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Totalizer 3").ChartArea = "ChartArea1"
+                    .Series.Add("Delta 3") : .Series("Delta 3").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 3").ChartArea = "ChartArea1"
+                End If
+                If bGroup(12) And mnuGroupsG13.Checked Then
+                    .Series.Add("Counter 3") : .Series("Counter 3").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Counter 3").ChartArea = "ChartArea1"
+                    If Not bGroup(11) And Not mnuGroupsG12.Checked Then .Series.Add("Delta 3") : .Series("Delta 3").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 3").ChartArea = "ChartArea1"
+                End If
+                If bGroup(14) And mnuGroupsG15.Checked Then
+                    .Series.Add("Totalizer 4") : .Series("Totalizer 4").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Totalizer 4").ChartArea = "ChartArea1"
+                    .Series.Add("Delta 4") : .Series("Delta 4").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 4").ChartArea = "ChartArea1"
+                End If
+                If bGroup(15) And mnuGroupsG16.Checked Then
+                    .Series.Add("Counter 4") : .Series("Counter 4").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Counter 4").ChartArea = "ChartArea1"
+                    If Not bGroup(14) And Not mnuGroupsG15.Checked Then .Series.Add("Delta 4") : .Series("Delta 4").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Delta 4").ChartArea = "ChartArea1"
+                End If
+                If bGroup(16) And mnuGroupsG17.Checked Then
+                    .Series.Add("GSM") : .Series("GSM").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("GSM").ChartArea = "ChartArea1"
+                End If
+                If bGroup(17) And mnuGroupsG18.Checked Then
+                    .Series.Add("GPS") : .Series("GPS").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("GPS").ChartArea = "ChartArea1"
+                End If
+                If bGroup(18) And mnuGroupsG19.Checked Then
+                    .Series.Add("Radio") : .Series("Radio").ChartType = DataVisualization.Charting.SeriesChartType.Spline : .Series("Radio").ChartArea = "ChartArea1"
+                End If
 
-            ' Each condition in this loop must match the one that created the series above.
-            ' Looking up a series by a name that was not added throws and ends the loop.
-            Try
-                For i As Integer = 0 To sIndex.Length - 1
-                    If bGroup(0) And mnuGroupsG1.Checked Then
-                        .Series("Dig IN 1").Points.Add(New Double() {CType(DIN1(i), Double)})
-                        .Series("Dig IN 2").Points.Add(New Double() {CType(DIN2(i), Double)})
-                        .Series("Dig IN 3").Points.Add(New Double() {CType(DIN3(i), Double)})
-                        .Series("Dig IN 4").Points.Add(New Double() {CType(DIN4(i), Double)})
-                        .Series("Out 1").Points.Add(New Double() {CType(DOUT1(i), Double)})
-                        .Series("Out 2").Points.Add(New Double() {CType(DOUT2(i), Double)})
-                        .Series("V Bat").Points.Add(New Double() {CType(VBAT(i), Double)})
-                        .Series("Pow").Points.Add(New Double() {CType(POW(i), Double)})
-                    End If
-                    If bGroup(1) And mnuGroupsG2.Checked Then
-                        .Series("Temp").Points.Add(New Double() {CType(TEMP(i), Double)})
-                        If Not mnuOptHideMinMax.Checked Then
-                            .Series("Temp Avg").Points.Add(New Double() {CType(TAVG(i), Double)})
-                            .Series("Temp Min").Points.Add(New Double() {CType(TMIN(i), Double)})
-                            .Series("Temp Max").Points.Add(New Double() {CType(TMAX(i), Double)})
+                ' Each condition in this loop must match the one that created the series above.
+                ' Looking up a series by a name that was not added throws and ends the loop.
+                Try
+                    For i As Integer = 0 To sIndex.Length - 1
+                        If bGroup(0) And mnuGroupsG1.Checked Then
+                            .Series("Dig IN 1").Points.Add(New Double() {CType(DIN1(i), Double)})
+                            .Series("Dig IN 2").Points.Add(New Double() {CType(DIN2(i), Double)})
+                            .Series("Dig IN 3").Points.Add(New Double() {CType(DIN3(i), Double)})
+                            .Series("Dig IN 4").Points.Add(New Double() {CType(DIN4(i), Double)})
+                            .Series("Out 1").Points.Add(New Double() {CType(DOUT1(i), Double)})
+                            .Series("Out 2").Points.Add(New Double() {CType(DOUT2(i), Double)})
+                            .Series("V Bat").Points.Add(New Double() {CType(VBAT(i), Double)})
+                            .Series("Pow").Points.Add(New Double() {CType(POW(i), Double)})
                         End If
-                    End If
-                    If bGroup(2) And mnuGroupsG3.Checked Then
-                        .Series("Analog 1").Points.Add(New Double() {CType(AI1(i), Double)})
-                        If Not mnuOptHideMinMax.Checked Then
-                            .Series("Analog 1 Avg").Points.Add(New Double() {CType(AAVG1(i), Double)})
-                            .Series("Analog 1 Min").Points.Add(New Double() {CType(AMIN1(i), Double)})
-                            .Series("Analog 1 Max").Points.Add(New Double() {CType(AMAX1(i), Double)})
+                        If bGroup(1) And mnuGroupsG2.Checked Then
+                            .Series("Temp").Points.Add(New Double() {CType(TEMP(i), Double)})
+                            If Not mnuOptHideMinMax.Checked Then
+                                .Series("Temp Avg").Points.Add(New Double() {CType(TAVG(i), Double)})
+                                .Series("Temp Min").Points.Add(New Double() {CType(TMIN(i), Double)})
+                                .Series("Temp Max").Points.Add(New Double() {CType(TMAX(i), Double)})
+                            End If
                         End If
-                    End If
-                    If bGroup(3) And mnuGroupsG4.Checked Then
-                        .Series("Analog 2").Points.Add(New Double() {CType(AI2(i), Double)})
-                        If Not mnuOptHideMinMax.Checked Then
-                            .Series("Analog 2 Avg").Points.Add(New Double() {CType(AAVG2(i), Double)})
-                            .Series("Analog 2 Min").Points.Add(New Double() {CType(AMIN2(i), Double)})
-                            .Series("Analog 2 Max").Points.Add(New Double() {CType(AMAX2(i), Double)})
+                        If bGroup(2) And mnuGroupsG3.Checked Then
+                            .Series("Analog 1").Points.Add(New Double() {CType(AI1(i), Double)})
+                            If Not mnuOptHideMinMax.Checked Then
+                                .Series("Analog 1 Avg").Points.Add(New Double() {CType(AAVG1(i), Double)})
+                                .Series("Analog 1 Min").Points.Add(New Double() {CType(AMIN1(i), Double)})
+                                .Series("Analog 1 Max").Points.Add(New Double() {CType(AMAX1(i), Double)})
+                            End If
                         End If
-                    End If
-                    If bGroup(5) And mnuGroupsG6.Checked Then
-                        .Series("Totalizer 1").Points.Add(New Double() {CType(TOT1(i), Double)})
-                        .Series("Delta 1").Points.Add(New Double() {CType(DELTA1(i), Double)})
-                    End If
-                    If bGroup(6) And mnuGroupsG7.Checked Then
-                        .Series("Counter 1").Points.Add(New Double() {CType(CNT1(i), Double)})
-                        If Not bGroup(5) And Not mnuGroupsG6.Checked Then .Series("Delta 1").Points.Add(New Double() {CType(DELTA1(i), Double)})
-                    End If
-                    If bGroup(8) And mnuGroupsG9.Checked Then
-                        .Series("Totalizer 2").Points.Add(New Double() {CType(TOT2(i), Double)})
-                        .Series("Delta 2").Points.Add(New Double() {CType(DELTA2(i), Double)})
-                    End If
-                    If bGroup(9) And mnuGroupsG10.Checked Then
-                        .Series("Counter 2").Points.Add(New Double() {CType(CNT2(i), Double)})
-                        If Not bGroup(8) And Not mnuGroupsG9.Checked Then .Series("Delta 2").Points.Add(New Double() {CType(DELTA2(i), Double)})
-                    End If
-                    If bGroup(11) And mnuGroupsG12.Checked Then
-                        .Series("Totalizer 3").Points.Add(New Double() {CType(TOT3(i), Double)})
-                        .Series("Delta 3").Points.Add(New Double() {CType(DELTA3(i), Double)})
-                    End If
-                    If bGroup(12) And mnuGroupsG13.Checked Then
-                        .Series("Counter 3").Points.Add(New Double() {CType(CNT3(i), Double)})
-                        If Not bGroup(11) And Not mnuGroupsG12.Checked Then .Series("Delta 3").Points.Add(New Double() {CType(DELTA3(i), Double)})
-                    End If
-                    If bGroup(14) And mnuGroupsG15.Checked Then
-                        .Series("Totalizer 4").Points.Add(New Double() {CType(TOT4(i), Double)})
-                        .Series("Delta 4").Points.Add(New Double() {CType(DELTA4(i), Double)})
-                    End If
-                    If bGroup(15) And mnuGroupsG16.Checked Then
-                        .Series("Counter 4").Points.Add(New Double() {CType(CNT4(i), Double)})
-                        If Not bGroup(14) And Not mnuGroupsG15.Checked Then .Series("Delta 4").Points.Add(New Double() {CType(DELTA4(i), Double)})
-                    End If
-                    If bGroup(16) And mnuGroupsG17.Checked Then
-                        .Series("GSM").Points.Add(New Double() {CType(GSM(i), Double)})
-                    End If
-                    If bGroup(17) And mnuGroupsG18.Checked Then
-                        .Series("GPS").Points.Add(New Double() {CType(GPS(i), Double)})
-                    End If
-                    If bGroup(18) And mnuGroupsG19.Checked Then
-                        .Series("Radio").Points.Add(New Double() {CType(RADIO(i), Double)})
-                    End If
-                Next
-            Catch ex As Exception
-                ' The loop stops at the first value that will not convert. Series keep the points
-                ' added so far, so that row and every later row are incomplete or missing.
-                MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Graph Render Error")
-                Console.WriteLine("GRAPH::RENDER::FILE::" & sLogFile & "::MSG" & ex.ToString)
-            End Try
-        End With
+                        If bGroup(3) And mnuGroupsG4.Checked Then
+                            .Series("Analog 2").Points.Add(New Double() {CType(AI2(i), Double)})
+                            If Not mnuOptHideMinMax.Checked Then
+                                .Series("Analog 2 Avg").Points.Add(New Double() {CType(AAVG2(i), Double)})
+                                .Series("Analog 2 Min").Points.Add(New Double() {CType(AMIN2(i), Double)})
+                                .Series("Analog 2 Max").Points.Add(New Double() {CType(AMAX2(i), Double)})
+                            End If
+                        End If
+                        If bGroup(5) And mnuGroupsG6.Checked Then
+                            .Series("Totalizer 1").Points.Add(New Double() {CType(TOT1(i), Double)})
+                            .Series("Delta 1").Points.Add(New Double() {CType(DELTA1(i), Double)})
+                        End If
+                        If bGroup(6) And mnuGroupsG7.Checked Then
+                            .Series("Counter 1").Points.Add(New Double() {CType(CNT1(i), Double)})
+                            If Not bGroup(5) And Not mnuGroupsG6.Checked Then .Series("Delta 1").Points.Add(New Double() {CType(DELTA1(i), Double)})
+                        End If
+                        If bGroup(8) And mnuGroupsG9.Checked Then
+                            .Series("Totalizer 2").Points.Add(New Double() {CType(TOT2(i), Double)})
+                            .Series("Delta 2").Points.Add(New Double() {CType(DELTA2(i), Double)})
+                        End If
+                        If bGroup(9) And mnuGroupsG10.Checked Then
+                            .Series("Counter 2").Points.Add(New Double() {CType(CNT2(i), Double)})
+                            If Not bGroup(8) And Not mnuGroupsG9.Checked Then .Series("Delta 2").Points.Add(New Double() {CType(DELTA2(i), Double)})
+                        End If
+                        If bGroup(11) And mnuGroupsG12.Checked Then
+                            .Series("Totalizer 3").Points.Add(New Double() {CType(TOT3(i), Double)})
+                            .Series("Delta 3").Points.Add(New Double() {CType(DELTA3(i), Double)})
+                        End If
+                        If bGroup(12) And mnuGroupsG13.Checked Then
+                            .Series("Counter 3").Points.Add(New Double() {CType(CNT3(i), Double)})
+                            If Not bGroup(11) And Not mnuGroupsG12.Checked Then .Series("Delta 3").Points.Add(New Double() {CType(DELTA3(i), Double)})
+                        End If
+                        If bGroup(14) And mnuGroupsG15.Checked Then
+                            .Series("Totalizer 4").Points.Add(New Double() {CType(TOT4(i), Double)})
+                            .Series("Delta 4").Points.Add(New Double() {CType(DELTA4(i), Double)})
+                        End If
+                        If bGroup(15) And mnuGroupsG16.Checked Then
+                            .Series("Counter 4").Points.Add(New Double() {CType(CNT4(i), Double)})
+                            If Not bGroup(14) And Not mnuGroupsG15.Checked Then .Series("Delta 4").Points.Add(New Double() {CType(DELTA4(i), Double)})
+                        End If
+                        If bGroup(16) And mnuGroupsG17.Checked Then
+                            .Series("GSM").Points.Add(New Double() {CType(GSM(i), Double)})
+                        End If
+                        If bGroup(17) And mnuGroupsG18.Checked Then
+                            .Series("GPS").Points.Add(New Double() {CType(GPS(i), Double)})
+                        End If
+                        If bGroup(18) And mnuGroupsG19.Checked Then
+                            .Series("Radio").Points.Add(New Double() {CType(RADIO(i), Double)})
+                        End If
+                    Next
+                Catch ex As Exception
+                    ' The loop stops at the first value that will not convert. Series keep the points
+                    ' added so far, so that row and every later row are incomplete or missing.
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Graph Render Error")
+                    Console.WriteLine("GRAPH::RENDER::FILE::" & sLogFile & "::MSG" & ex.ToString)
+                End Try
+            End With
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -828,11 +830,10 @@ Public Class frmGraph
     End Sub
 
     ''' <summary>
-    ''' The setting is toggled rather than copied from Checked. The two stay in step only if they
-    ''' start equal, which frmGraph_Load arranges by setting Checked from OptMMA.
+    ''' The setting follows Checked, which CheckOnClick has already flipped.
     ''' </summary>
     Private Sub mnuOptHideMinMax_Click(sender As Object, e As System.EventArgs) Handles mnuOptHideMinMax.Click
-        If My.Settings.OptMMA = True Then
+        If Not mnuOptHideMinMax.Checked Then
             My.Settings.OptMMA = False
         Else
             My.Settings.OptMMA = True
@@ -895,70 +896,72 @@ Public Class frmGraph
             Try
                 While Not MyReader.EndOfData
                     currentRow = MyReader.ReadFields()
-                    ' Column 1 gives the row kind: LOG rows carry data and TYPE rows carry column
-                    ' names. A row with fewer than two fields throws here, and the outer Catch
-                    ' then ends loading for the rest of the file.
-                    If currentRow(1) = "LOG" Then
-                        If bFirstVal Then
-                            ' Every array starts with one slot, so the first LOG row is written
-                            ' into slot 0 and only later rows grow the arrays. sIndex is grown
-                            ' first and the others are sized from its new length, which leaves
-                            ' each of them one slot longer than sIndex. Row count is taken from
-                            ' sIndex alone, so that extra slot is never written or plotted.
-                            ' Example: after the second row sIndex has 2 slots and the others have
-                            ' 3.
-                            ReDim Preserve sIndex(sIndex.Length)
-                            ReDim Preserve sType(sIndex.Length)
-                            ReDim Preserve sDateTime(sIndex.Length)
-                            ReDim Preserve DIN1(sIndex.Length)
-                            ReDim Preserve DIN2(sIndex.Length)
-                            ReDim Preserve DIN3(sIndex.Length)
-                            ReDim Preserve DIN4(sIndex.Length)
-                            ReDim Preserve DOUT1(sIndex.Length)
-                            ReDim Preserve DOUT2(sIndex.Length)
-                            ReDim Preserve VBAT(sIndex.Length)
-                            ReDim Preserve POW(sIndex.Length)
-                            ReDim Preserve TEMP(sIndex.Length)
-                            ReDim Preserve TAVG(sIndex.Length)
-                            ReDim Preserve TMIN(sIndex.Length)
-                            ReDim Preserve TMAX(sIndex.Length)
-                            ReDim Preserve AI1(sIndex.Length)
-                            ReDim Preserve AAVG1(sIndex.Length)
-                            ReDim Preserve AMIN1(sIndex.Length)
-                            ReDim Preserve AMAX1(sIndex.Length)
-                            ReDim Preserve AI2(sIndex.Length)
-                            ReDim Preserve AAVG2(sIndex.Length)
-                            ReDim Preserve AMIN2(sIndex.Length)
-                            ReDim Preserve AMAX2(sIndex.Length)
-                            ReDim Preserve HOUR1(sIndex.Length)
-                            ReDim Preserve TOT1(sIndex.Length)
-                            ReDim Preserve CNT1(sIndex.Length)
-                            ReDim Preserve DELTA1(sIndex.Length)
-                            ReDim Preserve HOUR2(sIndex.Length)
-                            ReDim Preserve TOT2(sIndex.Length)
-                            ReDim Preserve CNT2(sIndex.Length)
-                            ReDim Preserve DELTA2(sIndex.Length)
-                            ReDim Preserve HOUR3(sIndex.Length)
-                            ReDim Preserve TOT3(sIndex.Length)
-                            ReDim Preserve CNT3(sIndex.Length)
-                            ReDim Preserve DELTA3(sIndex.Length)
-                            ReDim Preserve HOUR4(sIndex.Length)
-                            ReDim Preserve TOT4(sIndex.Length)
-                            ReDim Preserve CNT4(sIndex.Length)
-                            ReDim Preserve DELTA4(sIndex.Length)
-                            ReDim Preserve GPS(sIndex.Length)
-                            ReDim Preserve GSM(sIndex.Length)
-                            ReDim Preserve RADIO(sIndex.Length)
+                    SyncLock oRowLock
+                        ' Column 1 gives the row kind: LOG rows carry data and TYPE rows carry column
+                        ' names. A row with fewer than two fields throws here, and the outer Catch
+                        ' then ends loading for the rest of the file.
+                        If currentRow(1) = "LOG" Then
+                            If bFirstVal Then
+                                ' Every array starts with one slot, so the first LOG row is written
+                                ' into slot 0 and only later rows grow the arrays. sIndex is grown
+                                ' first and the others are sized from its new length, which leaves
+                                ' each of them one slot longer than sIndex. Row count is taken from
+                                ' sIndex alone, so that extra slot is never written or plotted.
+                                ' Example: after the second row sIndex has 2 slots and the others have
+                                ' 3.
+                                ReDim Preserve sIndex(sIndex.Length)
+                                ReDim Preserve sType(sIndex.Length)
+                                ReDim Preserve sDateTime(sIndex.Length)
+                                ReDim Preserve DIN1(sIndex.Length)
+                                ReDim Preserve DIN2(sIndex.Length)
+                                ReDim Preserve DIN3(sIndex.Length)
+                                ReDim Preserve DIN4(sIndex.Length)
+                                ReDim Preserve DOUT1(sIndex.Length)
+                                ReDim Preserve DOUT2(sIndex.Length)
+                                ReDim Preserve VBAT(sIndex.Length)
+                                ReDim Preserve POW(sIndex.Length)
+                                ReDim Preserve TEMP(sIndex.Length)
+                                ReDim Preserve TAVG(sIndex.Length)
+                                ReDim Preserve TMIN(sIndex.Length)
+                                ReDim Preserve TMAX(sIndex.Length)
+                                ReDim Preserve AI1(sIndex.Length)
+                                ReDim Preserve AAVG1(sIndex.Length)
+                                ReDim Preserve AMIN1(sIndex.Length)
+                                ReDim Preserve AMAX1(sIndex.Length)
+                                ReDim Preserve AI2(sIndex.Length)
+                                ReDim Preserve AAVG2(sIndex.Length)
+                                ReDim Preserve AMIN2(sIndex.Length)
+                                ReDim Preserve AMAX2(sIndex.Length)
+                                ReDim Preserve HOUR1(sIndex.Length)
+                                ReDim Preserve TOT1(sIndex.Length)
+                                ReDim Preserve CNT1(sIndex.Length)
+                                ReDim Preserve DELTA1(sIndex.Length)
+                                ReDim Preserve HOUR2(sIndex.Length)
+                                ReDim Preserve TOT2(sIndex.Length)
+                                ReDim Preserve CNT2(sIndex.Length)
+                                ReDim Preserve DELTA2(sIndex.Length)
+                                ReDim Preserve HOUR3(sIndex.Length)
+                                ReDim Preserve TOT3(sIndex.Length)
+                                ReDim Preserve CNT3(sIndex.Length)
+                                ReDim Preserve DELTA3(sIndex.Length)
+                                ReDim Preserve HOUR4(sIndex.Length)
+                                ReDim Preserve TOT4(sIndex.Length)
+                                ReDim Preserve CNT4(sIndex.Length)
+                                ReDim Preserve DELTA4(sIndex.Length)
+                                ReDim Preserve GPS(sIndex.Length)
+                                ReDim Preserve GSM(sIndex.Length)
+                                ReDim Preserve RADIO(sIndex.Length)
+                            End If
+                            Parse_Fields(currentRow, iStream)
+                            ' Stays True for the rest of the file, so every LOG row after the first
+                            ' appends a slot before it is parsed.
+                            bFirstVal = True
+                        ElseIf currentRow(1) = "TYPE" Then
+                            Parse_header(currentRow)
+                        Else
+                            Console.WriteLine("GRAPH::LOAD::HEADER_ERR::" & String.Join(";", currentRow))
                         End If
-                        Parse_Fields(currentRow, iStream)
-                        ' Stays True for the rest of the file, so every LOG row after the first
-                        ' appends a slot before it is parsed.
-                        bFirstVal = True
-                    ElseIf currentRow(1) = "TYPE" Then
-                        Parse_header(currentRow)
-                    Else
-                        Console.WriteLine("GRAPH::LOAD::HEADER_ERR::" & String.Join(";", currentRow))
-                    End If
+                    End SyncLock
                 End While
             Catch ex As Exception
                 MsgBox(ex.ToString, MsgBoxStyle.Exclamation, "Graph Load Error")
@@ -970,6 +973,12 @@ Public Class frmGraph
     ''' Indices 0 to 18 are set by Parse_header, one per header group in the order listed there.
     ''' </summary>
     Dim bGroup(19) As Boolean
+
+    ''' <summary>
+    ''' LoadFile holds it while it stores a row and Render while it reads the rows, so Render never
+    ''' sees a row or a TYPE row half stored.
+    ''' </summary>
+    Dim oRowLock As New Object
 
     ''' <summary>
     ''' False until the first LOG row has been stored in slot 0 of every array.

@@ -102,6 +102,33 @@ Public Class FrmGraphTests
     End Sub
 
     <Fact>
+    Public Sub EmptyFieldKeepsItsColumnAndShortLineIsLeftOut()
+        Dim oEmpty = OpenLog(MakeLog("empty.csv", "GSM;GPS", "1;LOG;d1;;5", "2;LOG;d2;-71;6"))
+        Assert.Equal({0.0, -71.0}, Values(oEmpty, "GSM"))
+        Assert.Equal({5.0, 6.0}, Values(oEmpty, "GPS"))
+        Dim oShort = OpenLog(MakeLog("short.csv", Temp, "1;LOG;d1;20;20;19;21", "2;LOG;d2;22;21", "3;LOG;d3;23;21;19;24"))
+        Assert.Equal({20.0, 23.0}, Values(oShort, "Temp"))
+        Assert.Equal({21.0, 24.0}, Values(oShort, "Temp Max"))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWhileLoadingLeavesTheProgramRunning()
+        Dim sFile As String = MakeLog("long.csv", Temp, Enumerable.Range(1, 20000).Select(Function(i) i & ";LOG;d;20;20;19;21").ToArray)
+        Dim oGraph As ValnoVia.FrmGraph = Ui(Function()
+                                                 MyProject.Forms.FrmMain.OpenGraph(sFile)
+                                                 Dim oLoading = CType(MyProject.Forms.FrmMain.MdiChildren.Last, ValnoVia.FrmGraph)
+                                                 oLoading.Close()
+                                                 Return oLoading
+                                             End Function)
+        Dim oLoader = CType(GetType(ValnoVia.FrmGraph).GetField("_BgwLoader", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(oGraph), ComponentModel.BackgroundWorker)
+        Assert.True(oLoader.IsBusy)
+        WaitFor(Function() Not oLoader.IsBusy)
+        ' The thread that draws after loading has had its turn.
+        Threading.Thread.Sleep(500)
+        Assert.False(Ui(Function() MyProject.Forms.FrmMain.mnuFileCloseAll.Enabled))
+    End Sub
+
+    <Fact>
     Public Sub LaterTypeLineChangesTheColumnsOfTheLinesAfterIt()
         Dim sFile As String = MakeLog("types.csv", Temp & ";GSM", "1;LOG;d1;20;20;19;21;-70")
         IO.File.AppendAllLines(sFile, {"IDX;TYPE;DATE;GSM;" & Temp, "2;LOG;d2;-71;22;21;19;23"})
