@@ -69,6 +69,8 @@ Public Class HelpTests
     End Sub
 
     Private Shared Function Send() As String
+        ' The send before has ended only when its box is closed and the button is enabled again.
+        WaitFor(Function() MyProject.Forms.FrmBugRapport.btnSend.Enabled)
         Return CloseDialogOf(Sub() MyProject.Forms.FrmBugRapport.btnSend.PerformClick())
     End Function
 
