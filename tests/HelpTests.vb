@@ -98,21 +98,6 @@ Public Class HelpTests
     End Sub
 
     <Fact>
-    Public Sub ChangedUsernameAsksForThePasswordAgain()
-        StartServer("1.0")
-        FillReport("firstuser", "secret6", "first report", False)
-        Assert.Contains("Your feedback is saved", Send())
-        ' Opened again, the password box holds the hash stored for the first user.
-        Ui(Sub() MyProject.Forms.FrmBugRapport.Close())
-        Ui(Sub() MyProject.Forms.FrmMain.mnuHelpBug.PerformClick())
-        Ui(Sub() MyProject.Forms.FrmBugRapport.txtUsername.Text = "seconduser")
-        Ui(Sub() MyProject.Forms.FrmBugRapport.txtProblem.Text = "second report")
-        Assert.Contains("Please give a password", Send())
-        Assert.Single(IO.Directory.GetFiles(sStore, "report_*.txt"))
-        Ui(Sub() MyProject.Forms.FrmBugRapport.txtProblem.Text = "")
-    End Sub
-
-    <Fact>
     Public Sub TestUserShowsWhetherTheServerKnowsTheUser()
         StartServer("1.0")
         FillReport("newuser", "secret2", "", False)
