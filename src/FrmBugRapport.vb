@@ -22,7 +22,7 @@ Public Class FrmBugRapport
     End Function
 
     Private Sub BtnSend_Click(sender As Object, e As EventArgs) Handles btnSend.Click
-        Dim bValid As Boolean
+        Dim bAlertError As Boolean
 
         With My.Settings
             While txtUsername.TextLength < 5
@@ -70,7 +70,7 @@ Public Class FrmBugRapport
         txtProblem.Enabled = False
         mtbPassword.Enabled = False
         btnTestup.Enabled = False
-        bValid = True
+        bAlertError = True
 
         Try
             If Not CheckConnection() Then
@@ -86,14 +86,14 @@ Public Class FrmBugRapport
                               IIf(My.Settings.DBG_mail <> "", "&e=" & Uri.EscapeDataString(My.Settings.DBG_mail), "") & _
                               "&b=" & Uri.EscapeDataString(txtProblem.Text), True)
 
-            Dim stitle As String = ""
+            Dim sReply As String = ""
 
             If sResponse.LastIndexOf("SuccesFull") > -1 Then
 
-                ' bValid False selects the Information icon. Every other outcome keeps it True and
-                ' shows Exclamation.
-                bValid = False
-                stitle = "Your feedback is saved and will be looked at in the near future."
+                ' bAlertError False selects the Information icon. Every other outcome keeps it True
+                ' and shows Exclamation.
+                bAlertError = False
+                sReply = "Your feedback is saved and will be looked at in the near future."
 
                 ' Clearing the description also stops the close prompt from asking after a
                 ' successful send.
@@ -120,16 +120,16 @@ Public Class FrmBugRapport
 
                     ' "File::" starts a file error, which also holds "File:".
                     If sResponse.LastIndexOf("File:") > -1 And sResponse.LastIndexOf("File::") = -1 Then
-                        stitle = "Your file has arrived"
+                        sReply = "Your file has arrived"
                     ElseIf sResponse.LastIndexOf("::") > 0 Then
                         ' LastIndexOf = 0 holds only when the word occurs once, at the very start
                         ' of the response.
                         If sResponse.LastIndexOf("File") = 0 Then
-                            stitle = "File Error: " & sResponse.Replace("File::", "")
+                            sReply = "File Error: " & sResponse.Replace("File::", "")
                         ElseIf sResponse.LastIndexOf("SQL") = 0 Then
-                            stitle = "SQL Error: " & sResponse.Replace("SQL::", "")
+                            sReply = "SQL Error: " & sResponse.Replace("SQL::", "")
                         Else
-                            stitle = "Other Error: " & sResponse.Replace("Err::", "")
+                            sReply = "Other Error: " & sResponse.Replace("Err::", "")
                         End If
                     Else
                         Throw New Exception(sResponse)
@@ -137,13 +137,13 @@ Public Class FrmBugRapport
                 End If
             Else
                 If sResponse.LastIndexOf("NoUid") > -1 Then
-                    stitle = "Error: No user id given"
+                    sReply = "Error: No user id given"
                 Else
-                    stitle = "Return: " & sResponse '---to handle when something no yet known goes wrong, even if we do the best to cover all possibilities
+                    sReply = "Return: " & sResponse '---to handle when something no yet known goes wrong, even if we do the best to cover all possibilities
                 End If
             End If
             Debug.WriteLine(sResponse)
-            MsgBox(stitle, IIf(bValid, MsgBoxStyle.Exclamation, MsgBoxStyle.Information), "Bug Rapport")
+            MsgBox(sReply, IIf(bAlertError, MsgBoxStyle.Exclamation, MsgBoxStyle.Information), "Bug Rapport")
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Bug Rapport")
@@ -154,7 +154,7 @@ Public Class FrmBugRapport
         txtProblem.Enabled = True
         mtbPassword.Enabled = True
         btnTestup.Enabled = True
-        bValid = False
+        bAlertError = False
     End Sub
 
     Private Sub FrmBugRapport_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -355,8 +355,8 @@ Public Class FrmBugRapport
                             ' sent once, with its values joined by commas by NameValueCollection.
                             ' The escaped values go into the form unescaped.
                             Dim aParameters As String() = sParameters.Split("&")
-                            For xx0 As Integer = 0 To aParameters.Length - 1
-                                Dim sKeyPair As String() = aParameters(xx0).Split("=")
+                            For i As Integer = 0 To aParameters.Length - 1
+                                Dim sKeyPair As String() = aParameters(i).Split("=")
                                 nvColl.Add(sKeyPair(0), System.Uri.UnescapeDataString(sKeyPair(1)))
                             Next
 
