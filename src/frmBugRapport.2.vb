@@ -223,16 +223,16 @@ Public Class frmBugRapport
                     .KeepAlive = False
                     If sFiles.Length = 0 Then
                         'write post data
-                        Dim byteShit As Byte() = encoding.GetBytes(sParameters)
+                        Dim parameterBytes As Byte() = encoding.GetBytes(sParameters)
 
-                        .ContentLength = byteShit.Length
+                        .ContentLength = parameterBytes.Length
                         .ContentType = "application/x-www-form-urlencoded"
 
                         .Method = "GET" 'Get content
                         If bUseForm Then
                             .Method = "POST" 'Post content
                             Using stream As Stream = request.GetRequestStream()
-                                stream.Write(byteShit, 0, byteShit.Length)
+                                stream.Write(parameterBytes, 0, parameterBytes.Length)
                             End Using
                         End If
                     Else
