@@ -274,13 +274,13 @@ Public Class FrmGraph
     ''' ColumnIndices, and the HashSet keeps the name once. Every TYPE line calls this again, so a
     ''' later header replaces the mapping and the flags for the lines that follow it.
     ''' </summary>
-    Private Sub Parse_header(sStream() As String)
+    Private Sub Parse_header(sFields() As String)
         ' Maak dictionary zodat getal en kolomnaam naar elkaar toe zijn te vertalen
         ColumnIndices.Clear()
         EnabledColumns.Clear()
-        For iCol As Integer = 0 To sStream.Length - 1
-            ColumnIndices(sStream(iCol)) = iCol
-            EnabledColumns.Add(sStream(iCol))
+        For iCol As Integer = 0 To sFields.Length - 1
+            ColumnIndices(sFields(iCol)) = iCol
+            EnabledColumns.Add(sFields(iCol))
         Next
 
         ' Kolomnamen van de velden die in de graph beschikbaar kunnen zijn
@@ -335,114 +335,114 @@ Public Class FrmGraph
     ''' group but missing from the header gives "". A line shorter than the header is left out
     ''' whole, so every list keeps one entry per line.
     ''' </summary>
-    Private Sub Parse_Fields(sStream() As String, Place As Integer)
+    Private Sub Parse_Fields(sFields() As String, Place As Integer)
         Try
-            If ColumnIndices.Values.Any(Function(iCol) iCol >= sStream.Length) Then Exit Sub
+            If ColumnIndices.Values.Any(Function(iCol) iCol >= sFields.Length) Then Exit Sub
             ' We gaan uit van dat de gegevens in de volgende kolommen staan :
 
-            sIndex.Add(sStream(0))
-            sType.Add(sStream(1))
-            sDateTime.Add(sStream(2))
+            sIndex.Add(sFields(0))
+            sType.Add(sFields(1))
+            sDateTime.Add(sFields(2))
 
             If bGroup(0) Then
-                DIN1.Add(If(ColumnIndices.ContainsKey("DIN1"), sStream(ColumnIndices("DIN1")), ""))
-                DIN2.Add(If(ColumnIndices.ContainsKey("DIN2"), sStream(ColumnIndices("DIN2")), ""))
-                DIN3.Add(If(ColumnIndices.ContainsKey("DIN3"), sStream(ColumnIndices("DIN3")), ""))
-                DIN4.Add(If(ColumnIndices.ContainsKey("DIN4"), sStream(ColumnIndices("DIN4")), ""))
-                DOUT1.Add(If(ColumnIndices.ContainsKey("DOUT1"), sStream(ColumnIndices("DOUT1")), ""))
-                DOUT2.Add(If(ColumnIndices.ContainsKey("DOUT2"), sStream(ColumnIndices("DOUT2")), ""))
-                VBAT.Add(If(ColumnIndices.ContainsKey("VBAT"), sStream(ColumnIndices("VBAT")), ""))
-                POW.Add(If(ColumnIndices.ContainsKey("POW"), sStream(ColumnIndices("POW")), ""))
+                DIN1.Add(If(ColumnIndices.ContainsKey("DIN1"), sFields(ColumnIndices("DIN1")), ""))
+                DIN2.Add(If(ColumnIndices.ContainsKey("DIN2"), sFields(ColumnIndices("DIN2")), ""))
+                DIN3.Add(If(ColumnIndices.ContainsKey("DIN3"), sFields(ColumnIndices("DIN3")), ""))
+                DIN4.Add(If(ColumnIndices.ContainsKey("DIN4"), sFields(ColumnIndices("DIN4")), ""))
+                DOUT1.Add(If(ColumnIndices.ContainsKey("DOUT1"), sFields(ColumnIndices("DOUT1")), ""))
+                DOUT2.Add(If(ColumnIndices.ContainsKey("DOUT2"), sFields(ColumnIndices("DOUT2")), ""))
+                VBAT.Add(If(ColumnIndices.ContainsKey("VBAT"), sFields(ColumnIndices("VBAT")), ""))
+                POW.Add(If(ColumnIndices.ContainsKey("POW"), sFields(ColumnIndices("POW")), ""))
             End If
             If bGroup(1) Then
-                TEMP.Add(If(ColumnIndices.ContainsKey("TEMP"), sStream(ColumnIndices("TEMP")), ""))
-                TAVG.Add(If(ColumnIndices.ContainsKey("TAVG"), sStream(ColumnIndices("TAVG")), ""))
-                TMIN.Add(If(ColumnIndices.ContainsKey("TMIN"), sStream(ColumnIndices("TMIN")), ""))
-                TMAX.Add(If(ColumnIndices.ContainsKey("TMAX"), sStream(ColumnIndices("TMAX")), ""))
+                TEMP.Add(If(ColumnIndices.ContainsKey("TEMP"), sFields(ColumnIndices("TEMP")), ""))
+                TAVG.Add(If(ColumnIndices.ContainsKey("TAVG"), sFields(ColumnIndices("TAVG")), ""))
+                TMIN.Add(If(ColumnIndices.ContainsKey("TMIN"), sFields(ColumnIndices("TMIN")), ""))
+                TMAX.Add(If(ColumnIndices.ContainsKey("TMAX"), sFields(ColumnIndices("TMAX")), ""))
             End If
             If bGroup(2) Then
-                AI1.Add(If(ColumnIndices.ContainsKey("AI1"), sStream(ColumnIndices("AI1")), ""))
-                AAVG1.Add(If(ColumnIndices.ContainsKey("AAVG1"), sStream(ColumnIndices("AAVG1")), ""))
-                AMIN1.Add(If(ColumnIndices.ContainsKey("AMIN1"), sStream(ColumnIndices("AMIN1")), ""))
-                AMAX1.Add(If(ColumnIndices.ContainsKey("AMAX1"), sStream(ColumnIndices("AMAX1")), ""))
+                AI1.Add(If(ColumnIndices.ContainsKey("AI1"), sFields(ColumnIndices("AI1")), ""))
+                AAVG1.Add(If(ColumnIndices.ContainsKey("AAVG1"), sFields(ColumnIndices("AAVG1")), ""))
+                AMIN1.Add(If(ColumnIndices.ContainsKey("AMIN1"), sFields(ColumnIndices("AMIN1")), ""))
+                AMAX1.Add(If(ColumnIndices.ContainsKey("AMAX1"), sFields(ColumnIndices("AMAX1")), ""))
             End If
             If bGroup(3) Then
-                AI2.Add(If(ColumnIndices.ContainsKey("AI2"), sStream(ColumnIndices("AI2")), ""))
-                AAVG2.Add(If(ColumnIndices.ContainsKey("AAVG2"), sStream(ColumnIndices("AAVG2")), ""))
-                AMIN2.Add(If(ColumnIndices.ContainsKey("AMIN2"), sStream(ColumnIndices("AMIN2")), ""))
-                AMAX2.Add(If(ColumnIndices.ContainsKey("AMAX2"), sStream(ColumnIndices("AMAX2")), ""))
+                AI2.Add(If(ColumnIndices.ContainsKey("AI2"), sFields(ColumnIndices("AI2")), ""))
+                AAVG2.Add(If(ColumnIndices.ContainsKey("AAVG2"), sFields(ColumnIndices("AAVG2")), ""))
+                AMIN2.Add(If(ColumnIndices.ContainsKey("AMIN2"), sFields(ColumnIndices("AMIN2")), ""))
+                AMAX2.Add(If(ColumnIndices.ContainsKey("AMAX2"), sFields(ColumnIndices("AMAX2")), ""))
             End If
             If bGroup(4) Then
-                HOUR1.Add(If(ColumnIndices.ContainsKey("HOUR1"), sStream(ColumnIndices("HOUR1")), ""))
+                HOUR1.Add(If(ColumnIndices.ContainsKey("HOUR1"), sFields(ColumnIndices("HOUR1")), ""))
             End If
             If bGroup(5) Then
-                TOT1.Add(If(ColumnIndices.ContainsKey("TOT1"), sStream(ColumnIndices("TOT1")), ""))
+                TOT1.Add(If(ColumnIndices.ContainsKey("TOT1"), sFields(ColumnIndices("TOT1")), ""))
                 ' DELTA1 gets one entry per line. It is filled here when TOT1 exists, or by the
                 ' counter group below when it does not, so DELTA1 stays aligned with sIndex either
                 ' way.
-                DELTA1.Add(If(ColumnIndices.ContainsKey("DELTA1"), sStream(ColumnIndices("DELTA1")), ""))
+                DELTA1.Add(If(ColumnIndices.ContainsKey("DELTA1"), sFields(ColumnIndices("DELTA1")), ""))
             End If
             If bGroup(6) Then
-                CNT1.Add(If(ColumnIndices.ContainsKey("CNT1"), sStream(ColumnIndices("CNT1")), ""))
+                CNT1.Add(If(ColumnIndices.ContainsKey("CNT1"), sFields(ColumnIndices("CNT1")), ""))
                 If Not bGroup(5) Then
-                    DELTA1.Add(If(ColumnIndices.ContainsKey("DELTA1"), sStream(ColumnIndices("DELTA1")), ""))
+                    DELTA1.Add(If(ColumnIndices.ContainsKey("DELTA1"), sFields(ColumnIndices("DELTA1")), ""))
                 End If
             End If
             ' alleen in Core module
             If bGroup(7) Then
-                HOUR2.Add(If(ColumnIndices.ContainsKey("HOUR2"), sStream(ColumnIndices("HOUR2")), ""))
+                HOUR2.Add(If(ColumnIndices.ContainsKey("HOUR2"), sFields(ColumnIndices("HOUR2")), ""))
             End If
 
             If bGroup(8) Then
-                TOT2.Add(If(ColumnIndices.ContainsKey("TOT2"), sStream(ColumnIndices("TOT2")), ""))
-                DELTA2.Add(If(ColumnIndices.ContainsKey("DELTA2"), sStream(ColumnIndices("DELTA2")), ""))
+                TOT2.Add(If(ColumnIndices.ContainsKey("TOT2"), sFields(ColumnIndices("TOT2")), ""))
+                DELTA2.Add(If(ColumnIndices.ContainsKey("DELTA2"), sFields(ColumnIndices("DELTA2")), ""))
             End If
             If bGroup(9) Then
-                CNT2.Add(If(ColumnIndices.ContainsKey("CNT2"), sStream(ColumnIndices("CNT2")), ""))
+                CNT2.Add(If(ColumnIndices.ContainsKey("CNT2"), sFields(ColumnIndices("CNT2")), ""))
                 If Not bGroup(8) Then
-                    DELTA2.Add(If(ColumnIndices.ContainsKey("DELTA2"), sStream(ColumnIndices("DELTA2")), ""))
+                    DELTA2.Add(If(ColumnIndices.ContainsKey("DELTA2"), sFields(ColumnIndices("DELTA2")), ""))
                 End If
             End If
             If bGroup(10) Then
-                HOUR3.Add(If(ColumnIndices.ContainsKey("HOUR3"), sStream(ColumnIndices("HOUR3")), ""))
+                HOUR3.Add(If(ColumnIndices.ContainsKey("HOUR3"), sFields(ColumnIndices("HOUR3")), ""))
             End If
             If bGroup(11) Then
-                TOT3.Add(If(ColumnIndices.ContainsKey("TOT3"), sStream(ColumnIndices("TOT3")), ""))
-                DELTA3.Add(If(ColumnIndices.ContainsKey("DELTA3"), sStream(ColumnIndices("DELTA3")), ""))
+                TOT3.Add(If(ColumnIndices.ContainsKey("TOT3"), sFields(ColumnIndices("TOT3")), ""))
+                DELTA3.Add(If(ColumnIndices.ContainsKey("DELTA3"), sFields(ColumnIndices("DELTA3")), ""))
             End If
             If bGroup(12) Then
-                CNT3.Add(If(ColumnIndices.ContainsKey("CNT3"), sStream(ColumnIndices("CNT3")), ""))
+                CNT3.Add(If(ColumnIndices.ContainsKey("CNT3"), sFields(ColumnIndices("CNT3")), ""))
                 If Not bGroup(11) Then
-                    DELTA3.Add(If(ColumnIndices.ContainsKey("DELTA3"), sStream(ColumnIndices("DELTA3")), ""))
+                    DELTA3.Add(If(ColumnIndices.ContainsKey("DELTA3"), sFields(ColumnIndices("DELTA3")), ""))
                 End If
             End If
             If bGroup(13) Then
-                HOUR4.Add(If(ColumnIndices.ContainsKey("HOUR4"), sStream(ColumnIndices("HOUR4")), ""))
+                HOUR4.Add(If(ColumnIndices.ContainsKey("HOUR4"), sFields(ColumnIndices("HOUR4")), ""))
             End If
             If bGroup(14) Then
-                TOT4.Add(If(ColumnIndices.ContainsKey("TOT4"), sStream(ColumnIndices("TOT4")), ""))
-                DELTA4.Add(If(ColumnIndices.ContainsKey("DELTA4"), sStream(ColumnIndices("DELTA4")), ""))
+                TOT4.Add(If(ColumnIndices.ContainsKey("TOT4"), sFields(ColumnIndices("TOT4")), ""))
+                DELTA4.Add(If(ColumnIndices.ContainsKey("DELTA4"), sFields(ColumnIndices("DELTA4")), ""))
             End If
             If bGroup(15) Then
-                CNT4.Add(If(ColumnIndices.ContainsKey("CNT4"), sStream(ColumnIndices("CNT4")), ""))
+                CNT4.Add(If(ColumnIndices.ContainsKey("CNT4"), sFields(ColumnIndices("CNT4")), ""))
                 If Not bGroup(14) Then
-                    DELTA4.Add(If(ColumnIndices.ContainsKey("DELTA4"), sStream(ColumnIndices("DELTA4")), ""))
+                    DELTA4.Add(If(ColumnIndices.ContainsKey("DELTA4"), sFields(ColumnIndices("DELTA4")), ""))
                 End If
             End If
             If bGroup(16) Then
-                GSM.Add(If(ColumnIndices.ContainsKey("GSM"), sStream(ColumnIndices("GSM")), ""))
+                GSM.Add(If(ColumnIndices.ContainsKey("GSM"), sFields(ColumnIndices("GSM")), ""))
                 ' Lege en foutieve (niet-numerieke) veldwaarden omzetten naar 0, want anders valt dat als spike met waarde 0.
                 If Not IsNumeric(GSM(GSM.count - 1)) Then GSM(GSM.Count - 1) = "0"
             End If
 
             If bGroup(17) Then
-                GPS.Add(If(ColumnIndices.ContainsKey("GPS"), sStream(ColumnIndices("GPS")), ""))
+                GPS.Add(If(ColumnIndices.ContainsKey("GPS"), sFields(ColumnIndices("GPS")), ""))
                 ' Lege en foutieve (niet-numerieke) veldwaarden omzetten naar 0, want anders valt dat als spike met waarde 0.
                 If Not IsNumeric(GPS(GPS.count - 1)) Then GPS(GPS.Count - 1) = "0"
             End If
 
             If bGroup(18) Then
-                RADIO.Add(If(ColumnIndices.ContainsKey("RADIO"), sStream(ColumnIndices("RADIO")), ""))
+                RADIO.Add(If(ColumnIndices.ContainsKey("RADIO"), sFields(ColumnIndices("RADIO")), ""))
             End If
         Catch ex As Exception
             Console.WriteLine("GRAPH::PARSE_FIELDS::FILE::" & Me.CsvLogFile & "::MSG" & ex.Message)
@@ -990,21 +990,21 @@ Public Class FrmGraph
         End If
         Using fs As New System.IO.StreamReader(CsvLogFile)
             Do While Not fs.EndOfStream
-                Dim sStream As String = fs.ReadLine()
+                Dim sLine As String = fs.ReadLine()
                 ' Only lines with at least two fields get past this check, because field 1 holds
                 ' the line type.
-                Dim sValue() As String = sStream.Split(New Char() {";"c}, StringSplitOptions.None)
-                If sValue.Length < 2 Then
+                Dim sFields() As String = sLine.Split(New Char() {";"c}, StringSplitOptions.None)
+                If sFields.Length < 2 Then
                     Continue Do
                 End If
                 ' LOG lines are data and TYPE lines are the header. A LOG line before any TYPE
                 ' line adds only the index, type and date, because all flags are still False.
-                If sValue(1) = "LOG" Then
-                    Parse_Fields(sValue, sIndex.Count)
-                ElseIf sValue(1) = "TYPE" Then
-                    Parse_header(sValue) ' Kolomkoppen inlezen, de eerste regel
+                If sFields(1) = "LOG" Then
+                    Parse_Fields(sFields, sIndex.Count)
+                ElseIf sFields(1) = "TYPE" Then
+                    Parse_header(sFields) ' Kolomkoppen inlezen, de eerste regel
                 Else
-                    Console.WriteLine("GRAPH::LOAD::HEADER_ERR: " & String.Join(";", sValue))
+                    Console.WriteLine("GRAPH::LOAD::HEADER_ERR: " & String.Join(";", sFields))
                 End If
             Loop
         End Using

@@ -150,11 +150,11 @@ Public Class frmGraph
     ''' columns, which have no menu item; they only shift column offsets in Parse_Fields and drive
     ''' the hour labels in Chart1_MouseMove.
     ''' </summary>
-    Private Sub Parse_header(ByVal sStream() As String)
+    Private Sub Parse_header(ByVal sFields() As String)
         Try
             'TYPE;DIN1;DIN2;DIN3;DIN4;DOUT1;DOUT2;VBAT;POW;TEMP;TAVG;TMIN;TMAX;AI1;AAVG1;AMIN1;AMAX1;AI2;AAVG2;AMIN2;AMAX2;HOUR1;TOT1;CNT1;DELTA1;HOUR2;TOT2;CNT2;DELTA2;HOUR3;TOT3;CNT3;DELTA3;HOUR4;TOT4;CNT4;DELTA4;GSM
 
-            If Array.IndexOf(sStream, "DIN1") > -1 Then
+            If Array.IndexOf(sFields, "DIN1") > -1 Then
                 bGroup(0) = True
                 ' A saved choice can only tick the item. When the setting is False, the current
                 ' check state is left as it is.
@@ -168,7 +168,7 @@ Public Class frmGraph
                 mnuGroupsG1.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "TEMP") > -1 Then
+            If Array.IndexOf(sFields, "TEMP") > -1 Then
                 bGroup(1) = True
                 If My.Settings.OptG2 Then mnuGroupsG2.Checked = True
                 mnuGroupsG2.Enabled = True
@@ -178,7 +178,7 @@ Public Class frmGraph
                 mnuGroupsG2.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "AI1") > -1 Then
+            If Array.IndexOf(sFields, "AI1") > -1 Then
                 bGroup(2) = True
                 If My.Settings.OptG3 Then mnuGroupsG3.Checked = True
                 mnuGroupsG3.Enabled = True
@@ -188,7 +188,7 @@ Public Class frmGraph
                 mnuGroupsG3.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "AI2") > -1 Then
+            If Array.IndexOf(sFields, "AI2") > -1 Then
                 bGroup(3) = True
                 If My.Settings.OptG4 Then mnuGroupsG4.Checked = True
                 mnuGroupsG4.Enabled = True
@@ -198,13 +198,13 @@ Public Class frmGraph
                 mnuGroupsG4.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "HOUR1") > -1 Then
+            If Array.IndexOf(sFields, "HOUR1") > -1 Then
                 bGroup(4) = True
             Else
                 bGroup(4) = False
             End If
 
-            If Array.IndexOf(sStream, "TOT1") > -1 Then
+            If Array.IndexOf(sFields, "TOT1") > -1 Then
                 bGroup(5) = True
                 If My.Settings.OptG6 Then mnuGroupsG6.Checked = True
                 mnuGroupsG6.Enabled = True
@@ -214,7 +214,7 @@ Public Class frmGraph
                 mnuGroupsG6.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "CNT1") > -1 Then
+            If Array.IndexOf(sFields, "CNT1") > -1 Then
                 bGroup(6) = True
                 If My.Settings.OptG7 Then mnuGroupsG7.Checked = True
                 mnuGroupsG7.Enabled = True
@@ -224,13 +224,13 @@ Public Class frmGraph
                 mnuGroupsG7.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "HOUR2") > -1 Then
+            If Array.IndexOf(sFields, "HOUR2") > -1 Then
                 bGroup(7) = True
             Else
                 bGroup(7) = False
             End If
 
-            If Array.IndexOf(sStream, "TOT2") > -1 Then
+            If Array.IndexOf(sFields, "TOT2") > -1 Then
                 bGroup(8) = True
                 If My.Settings.OptG9 Then mnuGroupsG9.Checked = True
                 mnuGroupsG9.Enabled = True
@@ -240,7 +240,7 @@ Public Class frmGraph
                 mnuGroupsG9.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "CNT2") > -1 Then
+            If Array.IndexOf(sFields, "CNT2") > -1 Then
                 bGroup(9) = True
                 If My.Settings.OptG10 Then mnuGroupsG10.Checked = True
                 mnuGroupsG10.Enabled = True
@@ -250,13 +250,13 @@ Public Class frmGraph
                 mnuGroupsG10.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "HOUR3") > -1 Then
+            If Array.IndexOf(sFields, "HOUR3") > -1 Then
                 bGroup(10) = True
             Else
                 bGroup(10) = False
             End If
 
-            If Array.IndexOf(sStream, "TOT3") > -1 Then
+            If Array.IndexOf(sFields, "TOT3") > -1 Then
                 bGroup(11) = True
                 If My.Settings.OptG12 Then mnuGroupsG12.Checked = True
                 mnuGroupsG12.Enabled = True
@@ -266,7 +266,7 @@ Public Class frmGraph
                 mnuGroupsG12.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "CNT3") > -1 Then
+            If Array.IndexOf(sFields, "CNT3") > -1 Then
                 bGroup(12) = True
                 If My.Settings.OptG13 Then mnuGroupsG13.Checked = True
                 mnuGroupsG13.Enabled = True
@@ -276,13 +276,13 @@ Public Class frmGraph
                 mnuGroupsG13.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "HOUR4") > -1 Then
+            If Array.IndexOf(sFields, "HOUR4") > -1 Then
                 bGroup(13) = True
             Else
                 bGroup(13) = False
             End If
 
-            If Array.IndexOf(sStream, "TOT4") > -1 Then
+            If Array.IndexOf(sFields, "TOT4") > -1 Then
                 bGroup(14) = True
                 If My.Settings.OptG15 Then mnuGroupsG15.Checked = True
                 mnuGroupsG15.Enabled = True
@@ -292,7 +292,7 @@ Public Class frmGraph
                 mnuGroupsG15.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "CNT4") > -1 Then
+            If Array.IndexOf(sFields, "CNT4") > -1 Then
                 bGroup(15) = True
                 If My.Settings.OptG16 Then mnuGroupsG16.Checked = True
                 mnuGroupsG16.Enabled = True
@@ -302,7 +302,7 @@ Public Class frmGraph
                 mnuGroupsG16.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "GSM") > -1 Then
+            If Array.IndexOf(sFields, "GSM") > -1 Then
                 bGroup(16) = True
                 If My.Settings.OptG17 Then mnuGroupsG17.Checked = True
                 mnuGroupsG17.Enabled = True
@@ -312,7 +312,7 @@ Public Class frmGraph
                 mnuGroupsG17.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "GPS") > -1 Then
+            If Array.IndexOf(sFields, "GPS") > -1 Then
                 bGroup(17) = True
                 If My.Settings.OptG18 Then mnuGroupsG18.Checked = True
                 mnuGroupsG18.Enabled = True
@@ -322,7 +322,7 @@ Public Class frmGraph
                 mnuGroupsG18.Enabled = False
             End If
 
-            If Array.IndexOf(sStream, "RADIO") > -1 Then
+            If Array.IndexOf(sFields, "RADIO") > -1 Then
                 bGroup(18) = True
                 If My.Settings.OptG19 Then mnuGroupsG19.Checked = True
                 mnuGroupsG19.Enabled = True
@@ -339,66 +339,66 @@ Public Class frmGraph
     ''' <summary>
     ''' Fills slot sIndex.Length - 1 of every column array from one LOG row. It relies on the bGroup
     ''' flags set by the last TYPE row, so a TYPE row must come before the LOG rows it describes.
-    ''' iStream is reset on every call, so its incoming value is never used.
+    ''' iColumn is reset on every call, so its incoming value is never used.
     ''' </summary>
-    Private Sub Parse_Fields(ByVal sStream() As String, ByRef iStream As Int16)
+    Private Sub Parse_Fields(ByVal sFields() As String, ByRef iColumn As Int16)
         Try
             'Store these three values, no checking required for availability
-            sIndex(sIndex.Length - 1) = sStream(0)
-            sType(sIndex.Length - 1) = sStream(1)
-            sDateTime(sIndex.Length - 1) = sStream(2)
+            sIndex(sIndex.Length - 1) = sFields(0)
+            sType(sIndex.Length - 1) = sFields(1)
+            sDateTime(sIndex.Length - 1) = sFields(2)
             ' Columns 0 to 2 are always index, type and date/time. Every later group is found only
-            ' by counting the widths of the groups before it, so iStream starts at 2 and each
+            ' by counting the widths of the groups before it, so iColumn starts at 2 and each
             ' present group advances it by its own column count. The If blocks must stay in the
             ' file's column order. Example: with DIN1 and TEMP present, TEMP is read from column
             ' 11 (2 + 8 + 1).
-            iStream = 2
+            iColumn = 2
             If bGroup(0) Then
                 'TYPE;DIN1;DIN2;DIN3;DIN4;DOUT1;DOUT2;VBAT;POW
-                DIN1(sIndex.Length - 1) = sStream(3)
-                DIN2(sIndex.Length - 1) = sStream(4)
-                DIN3(sIndex.Length - 1) = sStream(5)
-                DIN4(sIndex.Length - 1) = sStream(6)
-                DOUT1(sIndex.Length - 1) = sStream(7)
-                DOUT2(sIndex.Length - 1) = sStream(8)
-                VBAT(sIndex.Length - 1) = sStream(9)
-                POW(sIndex.Length - 1) = sStream(10)
-                iStream += 8
+                DIN1(sIndex.Length - 1) = sFields(3)
+                DIN2(sIndex.Length - 1) = sFields(4)
+                DIN3(sIndex.Length - 1) = sFields(5)
+                DIN4(sIndex.Length - 1) = sFields(6)
+                DOUT1(sIndex.Length - 1) = sFields(7)
+                DOUT2(sIndex.Length - 1) = sFields(8)
+                VBAT(sIndex.Length - 1) = sFields(9)
+                POW(sIndex.Length - 1) = sFields(10)
+                iColumn += 8
             End If
             If bGroup(1) Then
                 'TEMP;TAVG;TMIN;TMAX
-                TEMP(sIndex.Length - 1) = sStream(iStream + 1)
-                TAVG(sIndex.Length - 1) = sStream(iStream + 2)
-                TMIN(sIndex.Length - 1) = sStream(iStream + 3)
-                TMAX(sIndex.Length - 1) = sStream(iStream + 4)
-                iStream += 4
+                TEMP(sIndex.Length - 1) = sFields(iColumn + 1)
+                TAVG(sIndex.Length - 1) = sFields(iColumn + 2)
+                TMIN(sIndex.Length - 1) = sFields(iColumn + 3)
+                TMAX(sIndex.Length - 1) = sFields(iColumn + 4)
+                iColumn += 4
             End If
             If bGroup(2) Then
                 'AI1;AAVG1;AMIN1;AMAX1
-                AI1(sIndex.Length - 1) = sStream(iStream + 1)
-                AAVG1(sIndex.Length - 1) = sStream(iStream + 2)
-                AMIN1(sIndex.Length - 1) = sStream(iStream + 3)
-                AMAX1(sIndex.Length - 1) = sStream(iStream + 4)
-                iStream += 4
+                AI1(sIndex.Length - 1) = sFields(iColumn + 1)
+                AAVG1(sIndex.Length - 1) = sFields(iColumn + 2)
+                AMIN1(sIndex.Length - 1) = sFields(iColumn + 3)
+                AMAX1(sIndex.Length - 1) = sFields(iColumn + 4)
+                iColumn += 4
             End If
             If bGroup(3) Then
                 'AI2;AAVG2;AMIN2;AMAX2
-                AI2(sIndex.Length - 1) = sStream(iStream + 1)
-                AAVG2(sIndex.Length - 1) = sStream(iStream + 2)
-                AMIN2(sIndex.Length - 1) = sStream(iStream + 3)
-                AMAX2(sIndex.Length - 1) = sStream(iStream + 4)
-                iStream += 4
+                AI2(sIndex.Length - 1) = sFields(iColumn + 1)
+                AAVG2(sIndex.Length - 1) = sFields(iColumn + 2)
+                AMIN2(sIndex.Length - 1) = sFields(iColumn + 3)
+                AMAX2(sIndex.Length - 1) = sFields(iColumn + 4)
+                iColumn += 4
             End If
             If bGroup(4) Then
                 'HOUR1
-                HOUR1(sIndex.Length - 1) = sStream(iStream + 1)
-                iStream += 1
+                HOUR1(sIndex.Length - 1) = sFields(iColumn + 1)
+                iColumn += 1
             End If
             If bGroup(5) Then
                 'TOT1;DELTA1
-                TOT1(sIndex.Length - 1) = sStream(iStream + 1)
-                DELTA1(sIndex.Length - 1) = sStream(iStream + If(bGroup(6), 3, 2))
-                iStream += 2
+                TOT1(sIndex.Length - 1) = sFields(iColumn + 1)
+                DELTA1(sIndex.Length - 1) = sFields(iColumn + If(bGroup(6), 3, 2))
+                iColumn += 2
             End If
             ' A counter group has its own DELTA column only when the matching totalizer group is
             ' absent. When both are present the order is TOT1;CNT1;DELTA1, so CNT1 is the group's
@@ -406,95 +406,95 @@ Public Class frmGraph
             ' follow the same rule, and the offsets of every later group depend on it.
             If bGroup(6) Then
                 'CNT1("DELTA1")
-                CNT1(sIndex.Length - 1) = sStream(iStream + If(bGroup(5), 0, 1))
-                iStream += 1
+                CNT1(sIndex.Length - 1) = sFields(iColumn + If(bGroup(5), 0, 1))
+                iColumn += 1
                 'Only set when Group 5 is not selected!!
                 If Not bGroup(5) Then
-                    DELTA1(sIndex.Length - 1) = sStream(iStream + 1)
-                    iStream += 1
+                    DELTA1(sIndex.Length - 1) = sFields(iColumn + 1)
+                    iColumn += 1
                 End If
             End If
             If bGroup(7) Then
                 'HOUR2
-                HOUR2(sIndex.Length - 1) = sStream(iStream + 1)
-                iStream += 1
+                HOUR2(sIndex.Length - 1) = sFields(iColumn + 1)
+                iColumn += 1
             End If
             If bGroup(8) Then
                 'TOT2;DELTA2
-                TOT2(sIndex.Length - 1) = sStream(iStream + 1)
-                DELTA2(sIndex.Length - 1) = sStream(iStream + If(bGroup(9), 3, 2))
-                iStream += 2
+                TOT2(sIndex.Length - 1) = sFields(iColumn + 1)
+                DELTA2(sIndex.Length - 1) = sFields(iColumn + If(bGroup(9), 3, 2))
+                iColumn += 2
             End If
             If bGroup(9) Then
                 'CNT2("DELTA2")
-                CNT2(sIndex.Length - 1) = sStream(iStream + If(bGroup(8), 0, 1))
-                iStream += 1
+                CNT2(sIndex.Length - 1) = sFields(iColumn + If(bGroup(8), 0, 1))
+                iColumn += 1
                 'Only set when Group 8 is not selected!!
                 If Not bGroup(8) Then
-                    DELTA2(sIndex.Length - 1) = sStream(iStream + 1)
-                    iStream += 1
+                    DELTA2(sIndex.Length - 1) = sFields(iColumn + 1)
+                    iColumn += 1
                 End If
             End If
             If bGroup(10) Then
                 'HOUR3
-                HOUR3(sIndex.Length - 1) = sStream(iStream + 1)
-                iStream += 1
+                HOUR3(sIndex.Length - 1) = sFields(iColumn + 1)
+                iColumn += 1
             End If
             If bGroup(11) Then
                 'TOT3;DELTA3
-                TOT3(sIndex.Length - 1) = sStream(iStream + 1)
-                DELTA3(sIndex.Length - 1) = sStream(iStream + If(bGroup(12), 3, 2))
-                iStream += 2
+                TOT3(sIndex.Length - 1) = sFields(iColumn + 1)
+                DELTA3(sIndex.Length - 1) = sFields(iColumn + If(bGroup(12), 3, 2))
+                iColumn += 2
             End If
             If bGroup(12) Then
                 'CNT3("DELTA3")
-                CNT3(sIndex.Length - 1) = sStream(iStream + If(bGroup(11), 0, 1))
-                iStream += 1
+                CNT3(sIndex.Length - 1) = sFields(iColumn + If(bGroup(11), 0, 1))
+                iColumn += 1
                 'Only set when Group 11 is not selected!!
                 If Not bGroup(11) Then
-                    DELTA3(sIndex.Length - 1) = sStream(iStream + 1)
-                    iStream += 1
+                    DELTA3(sIndex.Length - 1) = sFields(iColumn + 1)
+                    iColumn += 1
                 End If
             End If
             If bGroup(13) Then
                 'HOUR4
-                HOUR4(sIndex.Length - 1) = sStream(iStream + 1)
-                iStream += 1
+                HOUR4(sIndex.Length - 1) = sFields(iColumn + 1)
+                iColumn += 1
             End If
             If bGroup(14) Then
                 'TOT4;DELTA4
-                TOT4(sIndex.Length - 1) = sStream(iStream + 1)
-                DELTA4(sIndex.Length - 1) = sStream(iStream + If(bGroup(15), 3, 2))
-                iStream += 2
+                TOT4(sIndex.Length - 1) = sFields(iColumn + 1)
+                DELTA4(sIndex.Length - 1) = sFields(iColumn + If(bGroup(15), 3, 2))
+                iColumn += 2
             End If
             If bGroup(15) Then
                 'CNT4("DELTA4")
-                CNT4(sIndex.Length - 1) = sStream(iStream + If(bGroup(14), 0, 1))
-                iStream += 1
+                CNT4(sIndex.Length - 1) = sFields(iColumn + If(bGroup(14), 0, 1))
+                iColumn += 1
                 'Only set when Group 14 is not selected!!
                 If Not bGroup(14) Then
-                    DELTA4(sIndex.Length - 1) = sStream(iStream + 1)
-                    iStream += 1
+                    DELTA4(sIndex.Length - 1) = sFields(iColumn + 1)
+                    iColumn += 1
                 End If
             End If
             If bGroup(16) Then
                 'GSM
-                GSM(sIndex.Length - 1) = sStream(iStream + 1)
+                GSM(sIndex.Length - 1) = sFields(iColumn + 1)
                 ' A non-numeric GSM value is stored as 0, so the Double conversion in Render
                 ' cannot fail on it. GPS below does the same, but no other column gets this check.
                 If Not IsNumeric(GSM(sIndex.Length - 1)) Then GSM(sIndex.Length - 1) = 0
-                iStream += 1
+                iColumn += 1
             End If
             If bGroup(17) Then
                 'GPS
-                GPS(sIndex.Length - 1) = sStream(iStream + 1)
+                GPS(sIndex.Length - 1) = sFields(iColumn + 1)
                 If Not IsNumeric(GPS(sIndex.Length - 1)) Then GPS(sIndex.Length - 1) = 0
-                iStream += 1
+                iColumn += 1
             End If
-            ' RADIO is the last group read, so iStream is not advanced after it.
+            ' RADIO is the last group read, so iColumn is not advanced after it.
             If bGroup(18) Then
                 'RADIO
-                RADIO(sIndex.Length - 1) = sStream(iStream + 1)
+                RADIO(sIndex.Length - 1) = sFields(iColumn + 1)
             End If
         Catch ex As Exception
             ' A short or malformed row stops filling at the failing column. The rest of that row's
@@ -892,7 +892,7 @@ Public Class frmGraph
             MyReader.SetDelimiters(";")
             Dim currentRow() As String
             'Loop through all lines in the file.
-            Dim iStream As Int16
+            Dim iColumn As Int16
             Try
                 While Not MyReader.EndOfData
                     currentRow = MyReader.ReadFields()
@@ -952,7 +952,7 @@ Public Class frmGraph
                                 ReDim Preserve GSM(sIndex.Length)
                                 ReDim Preserve RADIO(sIndex.Length)
                             End If
-                            Parse_Fields(currentRow, iStream)
+                            Parse_Fields(currentRow, iColumn)
                             ' Stays True for the rest of the file, so every LOG row after the first
                             ' appends a slot before it is parsed.
                             bFirstVal = True
