@@ -672,7 +672,7 @@ Public Class FrmGraph
                 ' Every list used below must hold at least sIndex.Count entries. Any exception
                 ' ends filling for all series at that row and shows a message box, and the series
                 ' keep the points added so far.
-                For Indx As Object = 0 To sIndex.count - 1
+                For Indx As Integer = 0 To sIndex.Count - 1
                     If (bGroup(0)) And (mnuGroupsG1.Checked) Then
                         .Series("Dig IN 1").Points.Add(DIN1(Indx))
                         .Series("Dig IN 2").Points.Add(DIN2(Indx))
