@@ -279,11 +279,11 @@ Public Class FrmBugRapport
         Return False
     End Function
 
-    Private Function Http_request(ByVal Uri As String, Optional ByVal sParameters As String = "", Optional ByVal bUseForm As Boolean = False, Optional ByRef sFiles As String = "") As String
+    Private Function Http_request(ByVal Uri As String, Optional ByVal sParameters As String = "", Optional ByVal bUseForm As Boolean = False, Optional ByRef sFile As String = "") As String
 
         ' Parameters go into the query string only for a GET without a file. Both callers pass
         ' bUseForm True, so their parameters go in the body.
-        If Not bUseForm And sParameters <> "" And sFiles.Length = 0 Then
+        If Not bUseForm And sParameters <> "" And sFile.Length = 0 Then
             Uri &= IIf(Uri.LastIndexOf("?") > 0, "&", "?") & sParameters
         End If
 
@@ -317,7 +317,7 @@ Public Class FrmBugRapport
                     .AllowAutoRedirect = True
                     .KeepAlive = False
 
-                    If sFiles.Length = 0 Then
+                    If sFile.Length = 0 Then
 
                         Dim b() As Byte = oEncoding.GetBytes(sParameters)
                         .ContentLength = b.Length
@@ -370,14 +370,14 @@ Public Class FrmBugRapport
                             Next
 
 
-                            If System.IO.File.Exists(sFiles) Then
+                            If System.IO.File.Exists(sFile) Then
 
                                 sHeaderTemplate = "Content-Disposition: form-data; name=""{0}""; filename=""{1}""" + Environment.NewLine + "Content-Type: application/octet-stream" + Environment.NewLine + Environment.NewLine
 
-                                Dim cHeader As Byte() = oEncoding.GetBytes(String.Format(sHeaderTemplate, "upfile", sFiles.Substring(sFiles.LastIndexOf("\") + 1)))
+                                Dim cHeader As Byte() = oEncoding.GetBytes(String.Format(sHeaderTemplate, "upfile", sFile.Substring(sFile.LastIndexOf("\") + 1)))
                                 MimeStream.Write(cHeader, 0, cHeader.Length)
 
-                                Using FileStrm As New FileStream(sFiles, FileMode.Open, FileAccess.Read)
+                                Using FileStrm As New FileStream(sFile, FileMode.Open, FileAccess.Read)
                                     ' A VB array bound of 1024 gives 1025 bytes. Only bytesRead of
                                     ' them are written each pass.
                                     Dim buffer As Byte() = New Byte(1024) {}

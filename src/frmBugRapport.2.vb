@@ -200,9 +200,9 @@ Public Class frmBugRapport
     Private Function http_request(Uri As String,
                                   Optional sParameters As String = "",
                                   Optional bUseForm As Boolean = False,
-                                  Optional ByRef sFiles As String = "") As String
+                                  Optional ByRef sFile As String = "") As String
 
-        If Not bUseForm And sParameters <> "" And sFiles.Length = 0 Then Uri = Uri & IIf(Uri.LastIndexOf("?") > 0, "&", "?") & sParameters
+        If Not bUseForm And sParameters <> "" And sFile.Length = 0 Then Uri = Uri & IIf(Uri.LastIndexOf("?") > 0, "&", "?") & sParameters
         http_request = ""
         Dim nCount As Short = 1
 
@@ -221,7 +221,7 @@ Public Class frmBugRapport
                     .ProtocolVersion = HttpVersion.Version11
                     .AllowAutoRedirect = True
                     .KeepAlive = False
-                    If sFiles.Length = 0 Then
+                    If sFile.Length = 0 Then
                         'write post data
                         Dim parameterBytes As Byte() = encoding.GetBytes(sParameters)
 
@@ -262,13 +262,13 @@ Public Class frmBugRapport
                                 requestStream.Write(formitembytes, 0, formitembytes.Length)
                                 requestStream.Write(boundaryBytes, 0, boundaryBytes.Length)
                             Next
-                            If File.Exists(sFiles) Then
+                            If File.Exists(sFile) Then
                                 Dim headerTemplate As String = "Content-Disposition: form-data; name=""{0}""; filename=""{1}""" & Environment.NewLine & "Content-Type: application/octet-stream" & Environment.NewLine & Environment.NewLine
-                                Dim header As String = String.Format(headerTemplate, "upfile", sFiles.Substring(sFiles.LastIndexOf("\") + 1))
+                                Dim header As String = String.Format(headerTemplate, "upfile", sFile.Substring(sFile.LastIndexOf("\") + 1))
                                 Dim headerbytes As Byte() = encoding.GetBytes(header)
                                 requestStream.Write(headerbytes, 0, headerbytes.Length)
 
-                                Using fileStream As New FileStream(sFiles, FileMode.Open, FileAccess.Read)
+                                Using fileStream As New FileStream(sFile, FileMode.Open, FileAccess.Read)
                                     Dim buffer As Byte() = New Byte(1024) {}
 
                                     Dim bytesRead As Int64 = fileStream.Read(buffer, 0, buffer.Length)
